@@ -31,6 +31,7 @@ Namespace BaseForm
         Public Event InforPanelDisplayed(ByVal sender As Object, ByVal panel As Panel)
 
         Public Sub New()
+            Font = New Font("Verdana", 12.0!)
             lblHeader = New Label With {.Name = "lblHeader", .Dock = DockStyle.Top, .Height = 24}
             cmdReset = New Button With {.Name = "cmdReset", .Text = "Reset", .Dock = DockStyle.Left, .Width = 80}
             pnlButton = New Panel With {.Name = "pnlButton", .Dock = DockStyle.Bottom, .Height = 24}
