@@ -75,6 +75,7 @@ Public Class StationDriver
     Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not f.Modal Then Continue For
+            If Dialog IsNot Nothing AndAlso Dialog(f) Then Continue For
             Dim answer = If(Answers.Count > 0, Answers.Dequeue(), "OK")
             Dim user = f.Controls.Find("txtUser", True)
             If user.Length > 0 Then
@@ -92,4 +93,7 @@ Public Class StationDriver
         tmrDialogs.Dispose()
         Host.Dispose()
     End Sub
+
+    ''' <summary>Set by a test that works a modal dialog itself: True for a form leaves it unanswered.</summary>
+    Public Dialog As Func(Of Form, Boolean)
 End Class

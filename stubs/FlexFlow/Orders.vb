@@ -10,12 +10,13 @@ Namespace FlexFlow
         Public Property Priority As Integer
         Public Property UOM As String
         Public Property EmployeeID As Integer
-        Public Property CreationTime As Date
-        Public Property RequestedStartTime As Date
-        Public Property RequestedFinishTime As Date
-        Public Property ActualStartTime As Date
-        Public Property ActualFinishTime As Date
-        Public Property ShippedTime As Date
+        ' The times as the forms show them (yyyy-MM-dd HH:mm), "" when unset.
+        Public Property CreationTime As String
+        Public Property RequestedStartTime As String
+        Public Property RequestedFinishTime As String
+        Public Property ActualStartTime As String
+        Public Property ActualFinishTime As String
+        Public Property ShippedTime As String
         Friend DetailValues As New Dictionary(Of String, String)
         Friend LineOrders As New List(Of LineOrder)
 
@@ -33,9 +34,10 @@ Namespace FlexFlow
             Return GetLineOrder(LineMgr.GetCurrentLine)
         End Function
 
-        ''' <summary>The order's line order on that line; Nothing gives its first line order.</summary>
+        ''' <summary>The order's line order on that line; Nothing gives its first line order that still
+        ''' has room, or its first when none has.</summary>
         Public Function GetLineOrder(ByVal line As Line) As LineOrder
-            If line Is Nothing Then Return LineOrders.FirstOrDefault()
+            If line Is Nothing Then Return If(LineOrders.Find(Function(l) l.StartedQuantity < l.LineQuantity + l.AllowOverBuild), LineOrders.FirstOrDefault())
             Return LineOrders.Find(Function(l) l.Line IsNot Nothing AndAlso l.Line.ID = line.ID)
         End Function
 

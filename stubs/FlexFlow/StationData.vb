@@ -144,9 +144,9 @@ Namespace FlexFlow
             Return If(value = "", 0, Integer.Parse(value, CultureInfo.InvariantCulture))
         End Function
 
-        Private Shared Function Time(ByVal e As XElement, ByVal name As String) As Date
+        Private Shared Function Time(ByVal e As XElement, ByVal name As String) As String
             Dim value = Text(e, name)
-            Return If(value = "", Date.MinValue, Date.Parse(value, CultureInfo.InvariantCulture))
+            Return If(value = "", "", Date.Parse(value, CultureInfo.InvariantCulture).ToString("yyyy-MM-dd HH:mm", CultureInfo.InvariantCulture))
         End Function
 
         Private Shared Function FindLine(ByVal id As String) As Line
