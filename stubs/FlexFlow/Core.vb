@@ -314,8 +314,8 @@ Namespace FlexFlow
                 Dim txtPassword As New TextBox With {.Name = "txtPassword", .Location = New Point(100, 44), .Width = 185, .UseSystemPasswordChar = True}
                 Dim cmdOK As New Button With {.Name = "cmdOK", .Text = "OK", .Location = New Point(124, 88), .DialogResult = DialogResult.OK}
                 Dim cmdCancel As New Button With {.Name = "cmdCancel", .Text = "Cancel", .Location = New Point(210, 88), .DialogResult = DialogResult.Cancel}
-                dlg.Controls.AddRange(New Control() {New Label With {.Text = "User", .Location = New Point(12, 15)}, txtUser,
-                                      New Label With {.Text = "Password", .Location = New Point(12, 47)}, txtPassword, cmdOK, cmdCancel})
+                dlg.Controls.AddRange(New Control() {New Label With {.Text = "User", .Location = New Point(12, 15), .AutoSize = True}, txtUser,
+                                      New Label With {.Text = "Password", .Location = New Point(12, 47), .AutoSize = True}, txtPassword, cmdOK, cmdCancel})
                 dlg.AcceptButton = cmdOK
                 dlg.CancelButton = cmdCancel
                 Result = LoginResult.Cancel
