@@ -32,13 +32,14 @@ Namespace FFComboBox
 End Namespace
 
 Namespace Packout
-    ''' <summary>Shows the packing configuration it is given and the packing state of the package
-    ''' held for that level in custom data.</summary>
+    ''' <summary>Shows the packing configuration it is given, one for each pack level (a box and its
+    ''' pallet), and the packing state of the package held for that level in custom data.</summary>
     Public Class frmPackInfor
         Inherits Form
 
         Private ReadOnly lstInfo As New ListBox With {.Name = "lstInfo", .Dock = DockStyle.Fill, .IntegralHeight = False}
-        Private m_Configuration As SortedList
+        ''' <summary>A copy of each configuration given, by its PACKAGELEVEL.</summary>
+        Private ReadOnly m_Levels As New SortedList
 
         Public Sub New()
             FormBorderStyle = FormBorderStyle.None
@@ -49,28 +50,30 @@ Namespace Packout
         Public Property PackoutParent As Form
 
         Public Sub SetConfiguration(ByVal settings As SortedList)
-            m_Configuration = settings
+            m_Levels(CStr(settings("PACKAGELEVEL"))) = New SortedList(settings)
             RefreshData()
         End Sub
 
         Public Sub ResetPackingInformation()
-            m_Configuration = Nothing
+            m_Levels.Clear()
             lstInfo.Items.Clear()
         End Sub
 
         Public Sub RefreshData()
             lstInfo.Items.Clear()
-            If m_Configuration Is Nothing Then Exit Sub
-            For Each entry As DictionaryEntry In m_Configuration
-                lstInfo.Items.Add(entry.Key & ": " & CStr(entry.Value))
+            For Each level As DictionaryEntry In m_Levels
+                Dim configuration = CType(level.Value, SortedList)
+                For Each entry As DictionaryEntry In configuration
+                    lstInfo.Items.Add(entry.Key & ": " & CStr(entry.Value))
+                Next
+                Dim pkg = TryCast(FlexFlow.UtilityMgr.GetCustomData(CStr(level.Key)), FlexFlow.Package)
+                If pkg IsNot Nothing Then
+                    pkg.Refresh()
+                    lstInfo.Items.Add("Package: " & pkg.SerialNumber)
+                    lstInfo.Items.Add("Status: " & pkg.Status.Description)
+                    lstInfo.Items.Add("Packed: " & pkg.CurrentCount & " / " & CStr(configuration("QUANTITYPERPACK")))
+                End If
             Next
-            Dim pkg = TryCast(FlexFlow.UtilityMgr.GetCustomData(CStr(m_Configuration("PACKAGELEVEL"))), FlexFlow.Package)
-            If pkg IsNot Nothing Then
-                pkg.Refresh()
-                lstInfo.Items.Add("Package: " & pkg.SerialNumber)
-                lstInfo.Items.Add("Status: " & pkg.Status.Description)
-                lstInfo.Items.Add("Packed: " & pkg.CurrentCount & " / " & CStr(m_Configuration("QUANTITYPERPACK")))
-            End If
         End Sub
     End Class
 End Namespace

@@ -82,12 +82,12 @@ Namespace FlexFlow
             GetPackage(pkg.SerialNumber).Status = New StatusInfo(0, status)
         End Sub
 
-        ''' <summary>True when the package, its units, its order and its part have allowed statuses;
-        ''' a status that is not allowed throws an FFException that names it.</summary>
+        ''' <summary>True when the package, the units packed in it (also through its child packages),
+        ''' its order and its part have allowed statuses; a status that is not allowed throws an FFException that names it.</summary>
         Public Shared Function StatusOK(ByVal pkg As Package, ByVal statuses As StatusBuilder) As Boolean
             Dim checks As New List(Of KeyValuePair(Of String, String))
             checks.Add(New KeyValuePair(Of String, String)("PKG", pkg.Status.Description))
-            For Each u In GetChildUnitsFromPackage(pkg)
+            For Each u In PackedUnits(pkg)
                 checks.Add(New KeyValuePair(Of String, String)("UNT", u.Status))
             Next
             If pkg.CurrProductionOrder IsNot Nothing Then checks.Add(New KeyValuePair(Of String, String)("PDO", pkg.CurrProductionOrder.Status.Description))
@@ -98,6 +98,11 @@ Namespace FlexFlow
                 End If
             Next
             Return True
+        End Function
+
+        ''' <summary>The units packed in the package and in the packages packed in it.</summary>
+        Private Shared Function PackedUnits(ByVal pkg As Package) As IEnumerable(Of Unit)
+            Return GetChildUnitsFromPackage(pkg).Concat(GetChildPackagesFromPackage(pkg).SelectMany(Function(p) PackedUnits(p)))
         End Function
 
         Private Shared Function Collect(ByVal packages As IEnumerable(Of Package)) As PackageCollection
