@@ -127,6 +127,9 @@ Namespace FlexFlow
                 For Each s In e.Elements("sn")
                     u.Serials(Text(s, "type")) = Text(s, "value")
                 Next
+                For Each d In e.Elements("detail")
+                    u.Details(Text(d, "key")) = Text(d, "value")
+                Next
                 Units.Add(u)
             Next
 
