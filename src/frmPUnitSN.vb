@@ -1343,6 +1343,8 @@ Partial Public Class frmPUnitSN
                     End If
                 End If
                 CreatePanel = CreatePanelWithGenBoard()
+                ' After an error the builder is gone: the panel goes too, so the next scan starts afresh.
+                If CreatePanel Then ResetFormVariable() : ShowSubForm()
                 'Create panel with board scanned and auto gen(Mix)
             ElseIf m_CreatePanel = "TRUE" And m_PanelBoardType = "FALSE" Then
                 ' The first scan only sets the panel and returns True. The prompt then switches to

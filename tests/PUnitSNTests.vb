@@ -192,6 +192,9 @@ Public Class PUnitSNTests
             d.Enter("txtUnitSN", "P-4")
             Assert.Equal(1000224, d.LastError)
             Assert.Empty(Children("P-4"))
+            ' The next panel starts afresh.
+            d.Enter("txtUnitSN", "P-1")
+            Assert.Equal({"B-001", "B-002"}, Children("P-1"))
         End Using
         Using d = Driver("DEPSCAN")
             d.Enter("txtUnitSN", "P-4")
