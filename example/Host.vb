@@ -29,6 +29,8 @@ Public Class Host
         Text = "Station " & StationMgr.CurrentStation.Name
         ClientSize = New Size(1180, 640)
         Controls.AddRange(New Control() {pnlTask, pnlInfo, lblOrder, lblPart, lblStation})
+        ' The station's permission to reset the unit detail, handed to the forms as the host does.
+        If ConfigurationMgr.GetStationConfigSetting("ALLOWRESETBUD") <> "" Then UtilityMgr.AddPersistentCustomData("ALLOWRESETBUD", ConfigurationMgr.GetStationConfigSetting("ALLOWRESETBUD"))
         AddHandler tmrPace.Tick, Sub()
                                      tmrPace.Stop()
                                      StartCycle()

@@ -621,6 +621,7 @@ Public Class frmGenSN
                         ElseIf intbt = vbNo Then
                             ' No abandons the batch. The function still returns False, which is
                             ' its default.
+                            FlexFlow.UtilityMgr.RemoveCustomData("SNQTY")
                             MyBase.ReloadDefaultTaskGroup()
                             IncompleteEventArgs = Nothing
                             Exit Function
