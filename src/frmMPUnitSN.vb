@@ -753,7 +753,7 @@ Public Class frmMPUnitSN
                                     ' In scan-only mode the panel is looked up by the first board
                                     ' serial scanned, which OnlyScanChild recorded.
                                     If m_BoardPanelSerialNumber <> "" Then
-                                        m_PanelSerialNumber = UnitMgr.GetUnit(m_BoardPanelSerialNumber, m_SNType, "")
+                                        m_PanelSerialNumber = UnitMgr.GetPanel(m_BoardPanelSerialNumber)
                                     End If
                                     Unit = m_PanelSerialNumber
                                     Part = Unit.Part
@@ -767,6 +767,8 @@ Public Class frmMPUnitSN
                                 End If
                                 txtUnitSN.Text = ""
                                 txtUnitSN.Focus()
+                            Else
+                                txtUnitSN.Text = ""
                             End If
                         End If
                     Else
@@ -1060,12 +1062,13 @@ Public Class frmMPUnitSN
             CreatePanelWithGenBoard = False
             Dim PanelIndex As Integer
             For PanelIndex = 0 To m_PanelNoOfBoardHT.Count - 1
+                m_PanelPartBuilder = m_PanelBuilder.CreatePanelPart()
                 m_PanelPartBuilder.Quantity = CInt(m_PanelNoOfBoardHT(PanelIndex).ToString)
                 m_PanelPartBuilder.part = PartMgr.GetPart(m_PanelPartHT(PanelIndex).ToString, m_PanelPartRevisionHT(PanelIndex).ToString)
                 m_PanelPartBuilder.SNFormat = m_PanelSNFormatHT(PanelIndex).ToString
                 m_PanelPartBuilder.Mask = m_PanelSNMaskHT(PanelIndex).ToString
                 m_PanelPartBuilder.Format = m_PanelBoardFormatHT(PanelIndex).ToString
-                m_PanelPartBuilder.AddUnitDetail(m_PanelUnitDetailHT(PanelIndex).ToString, m_PanelUnitDetailFieldHT(PanelIndex).ToString)
+                m_PanelPartBuilder.AddUnitDetail(m_PanelUnitDetailFieldHT(PanelIndex).ToString, m_PanelUnitDetailHT(PanelIndex).ToString)
                 m_PanelBuilder.AddPanelPart(m_PanelPartBuilder)
             Next
         Catch ex As FFException
