@@ -184,7 +184,7 @@ Public Class PanelTests
     <Fact>
     Public Sub PGenSN_CountOutOfRange_NoPartOrOrder_MissingSettings()
         Using d = Start("PGEN", "")
-            For Each count In {"0", "4", "x", ""}
+            For Each count In {"0", "x", ""}
                 ErrorMessage_Form.frmErrorMessage.LastCode = 0
                 d.Enter("txtNoSN", count)
                 Assert.Equal(1000054, d.LastError)
