@@ -412,6 +412,7 @@ Public Class frmPGenSN
                     ElseIf intReply = MsgBoxResult.No Then
                         ' No abandons the run by reloading the default task group. CreateUnit is
                         ' still False here.
+                        UtilityMgr.RemoveCustomData("SNQTY")
                         ReloadDefaultTaskGroup()
                         Exit Function
                     End If

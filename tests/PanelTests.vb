@@ -163,7 +163,7 @@ Public Class PanelTests
 
     <Fact>
     Public Sub PGenSN_GeneratedPanelSerialExists_YesSkipsItNoStops()
-        Dim xml = Data.Replace("<unit serial='SP1'", "<unit serial='P001' part='PNL-1'/><unit serial='P003' part='PNL-1'/><unit serial='SP1'")
+        Dim xml = Data.Replace("<unit serial='SP1'", "<unit serial='P001' part='PNL-1'/><unit serial='P004' part='PNL-1'/><unit serial='SP1'")
         Using d = Start("PGEN", xml:=xml)
             d.Answers.Enqueue("Yes")
             d.Enter("txtNoSN", "1")
@@ -172,11 +172,13 @@ Public Class PanelTests
             Assert.Equal("P002", d.Form.Unit.SerialNumber)
             d.Enter("cboMachineID", "M1")
             d.Pump(500)
+            ' No on the second panel of a run of two stops the run.
             d.Answers.Enqueue("No")
-            d.Enter("txtNoSN", "1")
-            d.Pump(500)
-            Assert.Equal(0, UnitMgr.GetUnit("P003").GetChildren().Count)
-            Assert.Null(UnitMgr.GetUnit("A003"))
+            d.Enter("txtNoSN", "2")
+            d.Pump(1500)
+            AssertBoards(UnitMgr.GetUnit("P003"), "A003", "A004", "B002")
+            Assert.Equal(0, UnitMgr.GetUnit("P004").GetChildren().Count)
+            Assert.Null(UnitMgr.GetUnit("P005"))
             Assert.IsType(Of frmPGenSN)(d.Form)
         End Using
     End Sub
