@@ -36,6 +36,10 @@ Namespace FlexFlow
             m_Items.Add(item)
         End Sub
 
+        Friend Sub AddRange(ByVal items As IEnumerable(Of T))
+            m_Items.AddRange(items)
+        End Sub
+
         Public ReadOnly Property Count() As Integer
             Get
                 Return m_Items.Count

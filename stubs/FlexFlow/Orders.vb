@@ -83,9 +83,7 @@ Namespace FlexFlow
         Public Shared Function GetActiveProductionOrders4Line_ToLoad(ByVal line As Line) As ProductionOrderCollection
             If line Is Nothing Then line = LineMgr.GetCurrentLine
             Dim result As New ProductionOrderCollection
-            For Each po In StationData.Orders.Where(Function(o) IsOpen(o) AndAlso o.GetLineOrder(line) IsNot Nothing)
-                result.Add(po)
-            Next
+            result.AddRange(StationData.Orders.Where(Function(o) IsOpen(o) AndAlso o.GetLineOrder(line) IsNot Nothing))
             Return If(result.Count = 0, Nothing, result)
         End Function
 

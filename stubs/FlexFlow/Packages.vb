@@ -62,9 +62,7 @@ Namespace FlexFlow
 
         Public Shared Function GetChildUnitsFromPackage(ByVal pkg As Package) As UnitCollection
             Dim result As New UnitCollection
-            For Each u In StationData.Units.Where(Function(x) x.PackageID = pkg.ID)
-                result.Add(u)
-            Next
+            result.AddRange(StationData.Units.Where(Function(x) x.PackageID = pkg.ID))
             Return result
         End Function
 
@@ -107,9 +105,7 @@ Namespace FlexFlow
 
         Private Shared Function Collect(ByVal packages As IEnumerable(Of Package)) As PackageCollection
             Dim result As New PackageCollection
-            For Each p In packages
-                result.Add(p)
-            Next
+            result.AddRange(packages)
             Return result
         End Function
     End Class

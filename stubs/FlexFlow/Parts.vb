@@ -7,9 +7,7 @@ Namespace FlexFlow
 
         Public Function GetParts() As PartCollection
             Dim result As New PartCollection
-            For Each p In StationData.Parts.Where(Function(x) x.PartFamily Is Me)
-                result.Add(p)
-            Next
+            result.AddRange(StationData.Parts.Where(Function(x) x.PartFamily Is Me))
             Return result
         End Function
 
@@ -61,7 +59,7 @@ Namespace FlexFlow
 
         Public Shared Function GetAllPartFamilies() As PartFamilyCollection
             Dim result As New PartFamilyCollection
-            StationData.Families.ForEach(AddressOf result.Add)
+            result.AddRange(StationData.Families)
             Return result
         End Function
 
@@ -93,13 +91,13 @@ Namespace FlexFlow
     Public NotInheritable Class LotControlMgr
         Public Shared Function GetMachines() As MachineCollection
             Dim result As New MachineCollection
-            StationData.Machines.ForEach(AddressOf result.Add)
+            result.AddRange(StationData.Machines)
             Return result
         End Function
 
         Public Shared Function GetLotControlInfo(ByVal machine As Machine) As LotControlCollection
             Dim result As New LotControlCollection
-            If machine IsNot Nothing Then machine.LotControls.ForEach(AddressOf result.Add)
+            If machine IsNot Nothing Then result.AddRange(machine.LotControls)
             Return result
         End Function
     End Class
@@ -118,15 +116,13 @@ Namespace FlexFlow
         ''' <summary>The units received under the RMA.</summary>
         Public Shared Function GetRMAUnits(ByVal rma As RMA) As UnitCollection
             Dim result As New UnitCollection
-            For Each u In StationData.Units.Where(Function(x) x.RMANumber = rma.RMANumber)
-                result.Add(u)
-            Next
+            result.AddRange(StationData.Units.Where(Function(x) x.RMANumber = rma.RMANumber))
             Return result
         End Function
 
         Public Shared Function GetAllRMAs() As RMACollection
             Dim result As New RMACollection
-            StationData.RMAs.ForEach(AddressOf result.Add)
+            result.AddRange(StationData.RMAs)
             Return result
         End Function
     End Class
@@ -140,9 +136,7 @@ Namespace FlexFlow
         ''' <summary>The lots that are not closed, in data order.</summary>
         Public Shared Function GetOpenAuditLots() As AuditLotCollection
             Dim result As New AuditLotCollection
-            For Each lot In StationData.AuditLots.Where(Function(l) l.AuditStatus.Description.ToUpper <> "CLOSED")
-                result.Add(lot)
-            Next
+            result.AddRange(StationData.AuditLots.Where(Function(l) l.AuditStatus.Description.ToUpper <> "CLOSED"))
             Return result
         End Function
 

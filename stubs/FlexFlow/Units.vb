@@ -21,9 +21,7 @@ Namespace FlexFlow
         ''' <summary>The units on this panel.</summary>
         Public Function GetChildren() As UnitCollection
             Dim result As New UnitCollection
-            For Each u In StationData.Units.Where(Function(x) x.Panel Is Me)
-                result.Add(u)
-            Next
+            result.AddRange(StationData.Units.Where(Function(x) x.Panel Is Me))
             Return result
         End Function
 
@@ -31,9 +29,7 @@ Namespace FlexFlow
         Public Function GetPanelSiblings() As UnitCollection
             Dim result As New UnitCollection
             If Panel IsNot Nothing Then
-                For Each u In Panel.GetChildren().Where(Function(x) x IsNot Me)
-                    result.Add(u)
-                Next
+                result.AddRange(Panel.GetChildren().Where(Function(x) x IsNot Me))
             End If
             Return result
         End Function
