@@ -802,6 +802,7 @@ Public Class frmMPUnitSN
                 ' Reset PO clears all custom data before reloading. Reset PN below reloads without
                 ' clearing it.
                 UtilityMgr.RemoveAllCustomData()
+                UtilityMgr.AddCustomData("SHOWSELECTPO", "TRUE")
                 ReloadDefaultTaskGroup()
             Else
                 txtUnitSN.Text = ""
@@ -816,7 +817,7 @@ Public Class frmMPUnitSN
 
     Private Sub lblSelectPN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblSelectPN.Click
         Try
-            If CheckAccess("Station", "UnitCreation", "ResetPartNumber") Then ReloadDefaultTaskGroup()
+            If CheckAccess("Station", "UnitCreation", "ResetPartNumber") Then UtilityMgr.AddCustomData("SHOWSELECTPN", "TRUE") : ReloadDefaultTaskGroup()
         Catch ex As FFException
             m_oErrForm.RaiseError(ex, "", "")
         Catch ex As Exception

@@ -1212,6 +1212,7 @@ Partial Public Class frmPUnitSN
             If CheckAccess("Station", "UnitCreation", "ResetProductionOrder") Then
                 ' Resetting the PO clears all custom data. Resetting the PN keeps it.
                 UtilityMgr.RemoveAllCustomData()
+                UtilityMgr.AddCustomData("SHOWSELECTPO", "TRUE")
                 MyBase.ReloadDefaultTaskGroup()
             Else
                 txtUnitSN.Text = ""
@@ -1228,6 +1229,7 @@ Partial Public Class frmPUnitSN
     Private Sub lblSelectPN_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblSelectPN.Click
         Try
             If CheckAccess("Station", "UnitCreation", "ResetPartNumber") Then
+                UtilityMgr.AddCustomData("SHOWSELECTPN", "TRUE")
                 MyBase.ReloadDefaultTaskGroup()
             End If
         Catch objException As FFException

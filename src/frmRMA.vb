@@ -223,6 +223,7 @@ Partial Public Class frmRMA
 			If CheckAccess("Station", "UnitCreation", "ResetProductionOrder") Then
 				' This clears every custom data entry, including RMA_NUMBER and ALLOWRESETRMA.
 				UtilityMgr.RemoveAllCustomData()
+				UtilityMgr.AddCustomData("SHOWSELECTPO", "TRUE")
 				Me.ReloadDefaultTaskGroup()
 			Else
 				cboRMANumber.Text = ""

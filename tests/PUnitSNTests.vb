@@ -44,6 +44,7 @@ Public Class PUnitSNTests
     <part number='BRD' revision='A' status='ACTIVE'/>
     <part number='SUB' revision='B' status='ACTIVE'><child number='PNL' revision='A'/></part>
   </family>
+  <order id='1' number='PO-1' part='PNL' revision='A' quantity='10' status='ACTIVE'/>
   <label code='1200261' text='Panel Serial Number'/>
   <label code='6000001' text='Top Panel Serial Number'/>
   <format name='BSN' prefix='B-' digits='3' next='1'/>
@@ -322,9 +323,11 @@ Public Class PUnitSNTests
             Assert.Equal("Board please", d.Control(Of Label)("lblUnitSN").Text)
             d.Answers.Enqueue("supervisor/sup")
             d.Click("lblSelectPN")
-            ' The panel in progress is dropped; the part stays.
-            Assert.Equal("Panel Serial Number", d.Control(Of Label)("lblUnitSN").Text)
-            Assert.Equal("PNL", d.Form.Part.PartNumber)
+            ' The part is asked for again.
+            Assert.IsType(Of frmPN)(d.Form)
+            Assert.Null(d.Form.Part)
+            d.Form.Part = PartMgr.GetPart("PNL", "A")
+            d.Form.ProductionOrder = ProductionOrderMgr.GetProductionOrder("PO-1")
             UtilityMgr.AddCustomData("ALLOWRESETPO", "TRUE")
             d.Form.ReloadDefaultTaskGroup()
             d.Pump()
@@ -332,6 +335,7 @@ Public Class PUnitSNTests
             d.Answers.Enqueue("supervisor/sup")
             d.Click("lblSelectPO")
             Assert.Null(UtilityMgr.GetCustomData("ALLOWRESETPO"))
+            Assert.Null(d.Form.ProductionOrder)
             Assert.IsType(Of frmPUnitSN)(d.Form)
         End Using
     End Sub

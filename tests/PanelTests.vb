@@ -11,6 +11,7 @@ Public Class PanelTests
   <employee id='1' name='operator' password='op'/>
   <employee id='2' name='supervisor' password='sup'>
     <right type='Station' section='UnitCreation' operation='ResetPartNumber'/>
+    <right type='Station' section='UnitCreation' operation='ResetProductionOrder'/>
   </employee>
   <station name='PGEN' line='1' employee='operator'>
     <task form='Input.frmPGenSN'>
@@ -91,6 +92,7 @@ Public Class PanelTests
     <part number='BRD-A' status='ACTIVE'/>
     <part number='BRD-B' status='ACTIVE'/>
   </family>
+  <order id='1' number='PO-1' part='PNL-1' quantity='10' status='ACTIVE'/>
   <machine description='M1'/>
   <format name='P' prefix='P' digits='3' next='1'/>
   <format name='A' prefix='A' digits='3' next='1'/>
@@ -311,6 +313,27 @@ Public Class PanelTests
             Assert.Equal("TRUE", UtilityMgr.GetCustomData("CLOSEBOX"))
             Assert.IsType(Of frmMachine)(d.Form)
             Assert.Null(d.Form.Unit)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MPUnitSN_ResetPNAndPO_AskForThePartOrTheOrderAgain()
+        Using d = Start("SCAN")
+            d.Form.ProductionOrder = ProductionOrderMgr.GetProductionOrder("PO-1")
+            UtilityMgr.AddCustomData("ALLOWRESETPN", "TRUE")
+            d.Form.ReloadDefaultTaskGroup()
+            d.Pump()
+            d.Answers.Enqueue("supervisor/sup")
+            d.Click("lblSelectPN")
+            Assert.Null(d.Form.Part)
+            Assert.NotNull(d.Form.ProductionOrder)
+            UtilityMgr.AddCustomData("ALLOWRESETPO", "TRUE")
+            d.Form.ReloadDefaultTaskGroup()
+            d.Pump()
+            d.Answers.Enqueue("supervisor/sup")
+            d.Click("lblSelectPO")
+            Assert.Null(d.Form.ProductionOrder)
+            Assert.IsType(Of frmMPUnitSN)(d.Form)
         End Using
     End Sub
 

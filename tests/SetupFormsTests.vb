@@ -41,6 +41,7 @@ Public Class SetupFormsTests
     <part number='CTL-200' status='ACTIVE'/>
   </family>
   <family name='Obsolete' status='INACTIVE'><part number='OLD-1' status='INACTIVE'/></family>
+  <order id='1' number='PO-1' part='CTL-100' quantity='10' status='ACTIVE'/>
   <machine description='SMT-01'/>
   <machine description='SMT-02'/>
   <rma number='RMA-1' quantity='2' status='0'/>
@@ -146,6 +147,7 @@ Public Class SetupFormsTests
     Public Sub ResetPO_NeedsARightThenClearsCustomDataAndReloads()
         Using d As New StationDriver(Data, "RMA")
             d.Enter("cboRMANumber", "RMA-1")
+            d.Form.ProductionOrder = ProductionOrderMgr.GetProductionOrder("PO-1")
             UtilityMgr.AddCustomData("ALLOWRESETPO", "TRUE")
             d.Form.ReloadDefaultTaskGroup()
             UtilityMgr.RemoveCustomData("RMA_NUMBER")
@@ -163,6 +165,7 @@ Public Class SetupFormsTests
             d.Click("lblSelectPO")
             d.Pump()
             Assert.Null(UtilityMgr.GetCustomData("RMA_NUMBER"))
+            Assert.Null(d.Form.ProductionOrder)
             Assert.IsType(Of frmRMA)(d.Form)
         End Using
     End Sub
