@@ -1163,9 +1163,10 @@ Partial Public Class frmPUnitSN
                             Else 'No problem can create panel and board
                                 ' m_DoNotCreatePanel is set when the scanned panel or first board
                                 ' does not exist in fill-panel mode. It is reported once and then
-                                ' cleared.
+                                ' cleared, and the form starts afresh as after a failed verification.
                                 If m_DoNotCreatePanel Then
                                     m_oErrForm.RaiseError(1000184, m_UnitSN, "frmPUnitSN::txtUnitSN_KeyPress")
+                                    ResetFormVariable() : ShowSubForm()
                                     txtUnitSN.Text = ""
                                     txtUnitSN.Focus()
                                     m_DoNotCreatePanel = False

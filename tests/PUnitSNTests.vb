@@ -197,14 +197,6 @@ Public Class PUnitSNTests
             d.Enter("txtUnitSN", "P-1")
             Assert.Equal({"B-001", "B-002"}, Children("P-1"))
         End Using
-        Using d = Driver("DEPSCAN")
-            d.Enter("txtUnitSN", "P-4")
-            d.Enter("txtUnitSN", "B-91")
-            d.Enter("txtUnitSN", "B-92")
-            Assert.Equal(1000226, d.LastError)
-            Assert.IsType(Of frmPUnitSN)(d.Form)
-            Assert.Empty(Children("P-4"))
-        End Using
     End Sub
 
     <Fact>
@@ -213,6 +205,13 @@ Public Class PUnitSNTests
             d.Enter("txtUnitSN", "P-9")
             Assert.Equal(1000184, d.LastError)
             Assert.Null(UnitMgr.GetUnit("P-9"))
+            ' The next panel starts afresh: it is validated again.
+            d.Enter("txtUnitSN", "P-4")
+            d.Enter("txtUnitSN", "B-91")
+            d.Enter("txtUnitSN", "B-92")
+            Assert.Equal(1000226, d.LastError)
+            Assert.IsType(Of frmPUnitSN)(d.Form)
+            Assert.Empty(Children("P-4"))
         End Using
         Using d = Driver("DEPSCAN")
             d.Enter("txtUnitSN", "P-2")
@@ -229,8 +228,6 @@ Public Class PUnitSNTests
         Using d = Driver("DEPONLY")
             d.Enter("txtUnitSN", "B-99")
             Assert.Equal(1000184, d.LastError)
-            d.Form.ReloadDefaultTaskGroup()
-            d.Pump()
             d.Enter("txtUnitSN", "B-H1")
             d.Enter("txtUnitSN", "B-H2")
             Assert.Equal("P-H", d.Form.Unit.SerialNumber)
