@@ -69,7 +69,9 @@ Public Class frmGenSN
         Try
             Dim strTemp As String
 
+            RemoveHandler cboPackageSN.KeyUp, AddressOf modMain.AutoCompleteCombo_KeyUp
             AddHandler cboPackageSN.KeyUp, AddressOf modMain.AutoCompleteCombo_KeyUp
+            RemoveHandler cboPackageSN.Leave, AddressOf modMain.AutoCompleteCombo_Leave
             AddHandler cboPackageSN.Leave, AddressOf modMain.AutoCompleteCombo_Leave
             ' SNQTY drives a loop across task-group cycles. It holds how many units are still to
             ' be created, and each pass through here creates one unit and closes. For example,
@@ -191,10 +193,12 @@ Public Class frmGenSN
             Dim strStartToPO As String = UCase(MyBase.Task.GetSetting("STARTTOPO"))
             m_GetSNNameFromTable = MyBase.Task.GetSetting("GETSNNAMEFROMPARTDETAIL")
             m_SNByAttribute = MyBase.Task.GetSetting("SNBYATTRIBUTE")
-            ' The setting text is converted to Boolean, so it must read as True or False. Other
-            ' text throws and is reported by the catch, and the settings after it are then not
-            ' read.
-            m_AutoGenerateSN = MyBase.Task.GetSetting("AUTOGENERATESN")
+            ' The setting text is converted to Boolean, so it must read as True or False; an
+            ' empty setting leaves it False. Other text throws and is reported by the catch, and
+            ' the function then returns False.
+            If MyBase.Task.GetSetting("AUTOGENERATESN") <> "" Then
+                m_AutoGenerateSN = MyBase.Task.GetSetting("AUTOGENERATESN")
+            End If
             ' PACKAGINGTYPE is read from the task group, not this task; cmdCloseBox_Click uses it
             ' to pick the closed status.
             m_PackagingType = clsFunction.GetSettingInTaskGroup(MyBase.Task.TaskGroup, MyBase.Task.Order, "PACKAGINGTYPE")
@@ -206,7 +210,7 @@ Public Class frmGenSN
             m_blnPanelSNFromPart = MyBase.Task.GetSetting("PANELSNFORMATFROMPART")
             m_PanelSNFromPart = MyBase.Task.GetSetting("PARTPANELSNFORMAT")
             m_PanelSNFormat = MyBase.Task.GetSetting("PANELSNFORMAT")
-            m_blnCBoardSNFromPart = MyBase.Task.GetSetting("PARTCBOARDSNFORMAT")
+            m_blnCBoardSNFromPart = MyBase.Task.GetSetting("CBOARDSNFORMATFROMPART")
             m_CBoardSNFromPart = MyBase.Task.GetSetting("PARTCBOARDSNFORMAT")
             m_CBoardSNFormat = MyBase.Task.GetSetting("CBOARDSNFORMAT")
             ' These flags must be exactly "TRUE"; they are not upper-cased, so "True" leaves the
@@ -387,8 +391,10 @@ Public Class frmGenSN
                 m_LotType = "FALSE"
             End If
         Catch ex As FFSystem.FFException
+            GetGlobalSetting = False
             m_oErrForm.RaiseError(ex)
         Catch ex As Exception
+            GetGlobalSetting = False
             m_oErrForm.RaiseError(ex)
         End Try
     End Function
@@ -410,9 +416,10 @@ Public Class frmGenSN
                 CloseSubForm()
                 Exit Sub
             End If
-            ' ISRESETBUD is persistent, so it is cleared on each show; cmdResetBUD_Click sets it
-            ' again.
+            ' ISRESETBUD is persistent, so it is cleared on each show and its button enabled;
+            ' cmdResetBUD_Click sets it again.
             FlexFlow.UtilityMgr.RemovePersistentCustomData("ISRESETBUD")
+            cmdResetBUD.Enabled = True
             Dim strReset As String = CStr(FlexFlow.UtilityMgr.GetCustomData("ALLOWRESETBUD"))
             If (strReset Is Nothing) = False And UCase(strReset) = "TRUE" Then
                 cmdResetBUD.Visible = True
@@ -868,13 +875,13 @@ Public Class frmGenSN
             m_Package = CType(FlexFlow.UtilityMgr.GetCustomData(m_PackageLevel), FlexFlow.Package)
             If Not m_Package Is Nothing Then
                 m_Package.Refresh()
-                MyBase.Packages.Add(m_Package)
                 ' A closed or force-closed box is forgotten and False is returned, so ShowSubForm
                 ' offers a new box. Both statuses come from cmdCloseBox_Click.
                 If UCase(m_Package.Status.Description) = "CLOSED" Or UCase(m_Package.Status.Description) = "FORCECLOSED" Then
                     FlexFlow.UtilityMgr.RemoveCustomData(m_PackageLevel)
                     Return False
                 Else
+                    MyBase.Packages.Add(m_Package)
                     Return True
                 End If
             Else
@@ -1153,6 +1160,11 @@ Public Class frmGenSN
                             Exit Sub
                         End If
                     End If
+                Else
+                    m_oErrForm.RaiseError(1000042, m_PackageSN)
+                    cboPackageSN.Text = ""
+                    cboPackageSN.Focus()
+                    Exit Sub
                 End If
 
                 ShowPackInfoPanel(Me.m_Package)
@@ -1160,6 +1172,7 @@ Public Class frmGenSN
                 ' Store data
                 FlexFlow.UtilityMgr.AddCustomData("Label", m_Package)
 
+                m_GeneratedSN = m_Package.SerialNumber
                 Call StoreData()
             Else
                 Dim m_AuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(UCase(cboPackageSN.Text))
@@ -1296,7 +1309,7 @@ Public Class frmGenSN
             ' opened below without asking.
             If m_LotType.ToUpper = "TRUE" Then
                 Icount = oAllOpenLots.Count
-                If Icount > 1 Then
+                If Icount >= 1 Then
                     oLot = CType(oAllOpenLots(Icount), FlexFlow.AuditLot)
                     If Not oLot Is Nothing Then
                         cboPackageSN.Items.Add(oLot.Description)

@@ -17,7 +17,7 @@ Public Class GenSNTests
   <station name='BATCH' line='1' employee='operator'>
     <task form='Input.frmGenSN'>
       <setting name='ALLOWCREATE' value='TRUE'/><setting name='SNFORMAT' value='U'/>
-      <setting name='MINGENSN' value='2'/><setting name='MAXGENSN' value='3'/><setting name='AUTOGENERATESN' value='False'/>
+      <setting name='MINGENSN' value='2'/><setting name='MAXGENSN' value='3'/>
     </task>
   </station>
   <station name='DUP' line='1' employee='operator'>
@@ -202,6 +202,11 @@ Public Class GenSNTests
             Assert.IsType(Of frmMachine)(d.Form)
             Assert.Equal("M-01", d.Form.GeneratedSerialNumber)
         End Using
+        ' A setting that cannot be read: the task is skipped.
+        Using d As New StationDriver(Data.Replace("value='M'/><setting name='AUTOGENERATESN' value='False'", "value='M'/><setting name='AUTOGENERATESN' value='Yes'"), "MEASURE")
+            Assert.IsType(Of frmMachine)(d.Form)
+            Assert.Null(d.Form.GeneratedSerialNumber)
+        End Using
     End Sub
 
     <Fact>
@@ -225,6 +230,10 @@ Public Class GenSNTests
         Using d As New StationDriver(Data, "OBAAUTO")
             d.Click("cmdOpenOBALot")
             Assert.Equal("LOT-2", d.Form.AuditLot.Description)
+        End Using
+        Using d As New StationDriver(Data.Replace("'LOT-2' status='AUDITING'", "'LOT-2' status='CLOSED'"), "OBAAUTO")
+            d.Click("cmdOpenOBALot")
+            Assert.Equal("LOT-1", d.Form.AuditLot.Description)
         End Using
         Using d As New StationDriver(Data.Replace("AUDITING", "CLOSED"), "OBA")
             d.Click("cmdOpenOBALot")
@@ -254,6 +263,7 @@ Public Class GenSNTests
             PackageMgr.UpdatePackageStatus(box, "CLOSED")
             Assert.IsType(Of frmGenSN)(Reload(d).Form)
             Assert.Null(UtilityMgr.GetCustomData("1"))
+            Assert.Equal(0, d.Form.Packages.Count)
         End Using
     End Sub
 
@@ -307,6 +317,11 @@ Public Class GenSNTests
             Assert.Equal(1000017, d.LastError)
             Assert.IsType(Of frmGenSN)(d.Form)
             Assert.Null(UtilityMgr.GetCustomData("1"))
+            ' A box that does not exist is not opened.
+            d.Enter("cboPackageSN", "B-99")
+            Assert.Equal(1000042, d.LastError)
+            Assert.IsType(Of frmGenSN)(d.Form)
+            Assert.Null(UtilityMgr.GetCustomData("Label"))
         End Using
     End Sub
 
@@ -355,6 +370,9 @@ Public Class GenSNTests
             d.Click("cmdResetBUD")
             Assert.False(button.Enabled)
             Assert.Equal(True, UtilityMgr.GetCustomData("ISRESETBUD"))
+            ' The same form shown again offers the reset again.
+            d.Form.ShowSubForm()
+            Assert.True(button.Enabled)
             Reload(d)
             Assert.Null(UtilityMgr.GetCustomData("ISRESETBUD"))
         End Using
