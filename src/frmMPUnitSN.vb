@@ -757,7 +757,7 @@ Public Class frmMPUnitSN
                                     End If
                                     Unit = m_PanelSerialNumber
                                     Part = Unit.Part
-                                    UtilityMgr.AddCustomData("UNIT", m_objUnit)
+                                    UtilityMgr.AddCustomData("UNIT", Unit)
                                     UtilityMgr.AddCustomData("SNTYPE", m_SNType)
                                     ' Clears the panel state so the next scan starts a new panel.
                                     m_PanelSerialNumber = Nothing
@@ -964,7 +964,7 @@ Public Class frmMPUnitSN
                 ' Boolean.ToString gives "True", so this passes the same value as m_StartToPO.
                 Dim UnitCol As UnitCollection = UnitMgr.FillPanel(CType(m_PanelBuilder, PanelBuilder), False, IIf(m_StartToPO.ToString.ToUpper = "TRUE", True, False), False)
                 If UnitCol Is Nothing Then
-                    m_booSPPanelError = False
+                    m_booSPPanelError = True
                     CreatePanel = False
                     Exit Function
                 End If

@@ -267,6 +267,7 @@ Public Class PanelTests
             Next
             Assert.IsType(Of frmMachine)(d.Form)
             Assert.Equal("SP100", d.Form.Unit.SerialNumber)
+            Assert.Same(d.Form.Unit, UtilityMgr.GetCustomData("UNIT"))
             Assert.Equal("PNL-1", d.Form.Part.PartNumber)
             AssertBoards(d.Form.Unit, "SA100", "SA101", "SB100")
         End Using
