@@ -231,10 +231,8 @@ Public Class frmMPGenSN
                 ' the order's part.
                 If Not Me.Part Is Nothing Then
                     Part = Me.Part
-                ElseIf Not Me.Unit Is Nothing Then
-                    If Not Me.Unit.Part Is Nothing Then
-                        Part = Me.Unit.Part
-                    End If
+                ElseIf Not Me.Unit Is Nothing AndAlso Not Me.Unit.Part Is Nothing Then
+                    Part = Me.Unit.Part
                 ElseIf Not Me.ProductionOrder Is Nothing Then
                     Part = Me.ProductionOrder.Part
                 ElseIf Not Me.Unit Is Nothing AndAlso Not Me.Unit.ProductionOrder Is Nothing Then
@@ -546,9 +544,11 @@ Public Class frmMPGenSN
             If KeyAscii(e) = Keys.Enter Then
                 If txtNoSN.Text <> "" Then
 
-                    ' IsNumeric accepts values such as 2.5, which CInt then rounds. Zero and
-                    ' negative values pass the 20 limit.
-                    If IsNumeric(txtNoSN.Text) Then
+                    ' IsNumeric accepts values such as 2.5, which CInt then rounds. The count must
+                    ' be at least 1, and it starts a new run, so a count left by a failed run is
+                    ' dropped.
+                    If IsNumeric(txtNoSN.Text) AndAlso CInt(txtNoSN.Text) > 0 Then
+                        FlexFlow.UtilityMgr.RemoveCustomData("SNQTY")
                         If Not ProductionOrder Is Nothing Then
                             ' Every branch enforces the same limit of 20, whatever the order
                             ' quantity.

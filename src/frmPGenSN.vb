@@ -246,13 +246,11 @@ Public Class frmPGenSN
             If m_GetSNNameFromTable.ToUpper = "TRUE" Then
                 If Not Me.Part Is Nothing Then
                     objPart = Me.Part
-                ElseIf Not Me.Unit Is Nothing Then
-                    If Not Me.Unit.Part Is Nothing Then
-                        objPart = Me.Unit.Part
-                    End If
+                ElseIf Not Me.Unit Is Nothing AndAlso Not Me.Unit.Part Is Nothing Then
+                    objPart = Me.Unit.Part
                 ElseIf Not Me.ProductionOrder Is Nothing Then
                     objPart = Me.ProductionOrder.Part
-                ElseIf Not Me.Unit.ProductionOrder Is Nothing Then
+                ElseIf Not Me.Unit Is Nothing AndAlso Not Me.Unit.ProductionOrder Is Nothing Then
                     If Not Me.Unit.ProductionOrder.Part Is Nothing Then
                         objPart = Me.Unit.ProductionOrder.Part
                     End If
@@ -287,7 +285,7 @@ Public Class frmPGenSN
             If m_MaxGenSN = "" Then m_MaxGenSN = "20"
             If m_bStartToPO = "" Then m_bStartToPO = "FALSE"
             ' When panels are not generated here, bStartToPO can also turn start-to-order on.
-            If m_CreatePanel = "FALSE" Then If m_bStartToPO = "TRUE" Then m_StartToPO = True
+            If m_CreatePanel <> "TRUE" Then If m_bStartToPO = "TRUE" Then m_StartToPO = True
         Catch ffex As FFSystem.FFException
             m_oErrForm.RaiseError(ffex, "frmPGenSN::GetGlobalSetting", "frmPGenSN::GetGlobalSetting")
             Return False
@@ -385,6 +383,8 @@ Public Class frmPGenSN
             If m_CreatePanel = "TRUE" Then
                 ' The panel itself gets a serial number and a unit only when GENRATEPANEL is TRUE.
                 m_UnitSN = GetNewSN()
+                ' No number was drawn, so no panel can be created.
+                If m_UnitSN = "" Then Return False
 
                 m_objUnit = UnitMgr.GetUnit(m_UnitSN)
                 If m_objUnit Is Nothing Then
@@ -403,9 +403,11 @@ Public Class frmPGenSN
                     strDisplay = m_UnitSN & " already exist in database, cannot create it again. Quantity serial number create : " & intCurrentSN & ".  Click Yes to Skip this serial number and continue generate the next serial number, Click No to stop the process."
                     intReply = MsgBox(strDisplay, MsgBoxStyle.YesNo, "Warning")
 
-                    ' Yes retries with the same count, which requests the next serial number.
+                    ' Yes retries with the same count, which requests the next serial number. The
+                    ' retry's result is this pass's result.
                     If intReply = MsgBoxResult.Yes Then
                         If CreateUnit(NoOfSN) = False Then
+                            Return False
                         Else
                             Return True
                         End If
@@ -431,9 +433,12 @@ Public Class frmPGenSN
 
                 ' The arguments are the REUSESN flag, the start-to-order flag, and False.
                 objUnitCollection = UnitMgr.FillPanel(m_PanelBuilder, IIf(m_ReuseSN.ToString.ToUpper = "TRUE", True, False), IIf(m_StartToPO.ToString.ToUpper = "TRUE", True, False), False)
-                ' Nothing was created. SNQTY is left unchanged, so the count is not used up.
+                ' Nothing was created. SNQTY is left unchanged, so the count is not used up, and a
+                ' fresh builder keeps this attempt's panel parts out of the next one.
                 If objUnitCollection.Count <= 0 Then
                     m_booSPPanelError = False
+                    m_PanelBuilder = New FlexFlow.PanelBuilder()
+                    m_PanelPartBuilder = Nothing
                     Return False
                 End If
 
@@ -442,7 +447,7 @@ Public Class frmPGenSN
 
                 ' With no panel number generated here, the panel is looked up from the first
                 ' created unit. The collection is indexed from 1.
-                If m_CreatePanel = "FALSE" Then
+                If m_CreatePanel <> "TRUE" Then
                     Me.Unit = CType(UnitMgr.GetPanel(CType(objUnitCollection(1), FlexFlow.Unit).SerialNumber), FlexFlow.Unit)
                 End If
 
@@ -620,8 +625,10 @@ Public Class frmPGenSN
                             Exit Sub
                         End If
                         ' TOTALSN holds the requested total, which the duplicate-number warning
-                        ' uses to work out how many were made.
+                        ' uses to work out how many were made. The entered count starts a new run,
+                        ' so a count left by a failed run is dropped.
                         UtilityMgr.AddCustomData("TOTALSN", txtNoSN.Text)
+                        UtilityMgr.RemoveCustomData("SNQTY")
                         If Not Me.ProductionOrder Is Nothing Then
                             If Me.ProductionOrder.OrderQuantity <= CInt(m_MaxGenSN) Then
                                 If (CInt(txtNoSN.Text) <= CInt(m_MaxGenSN)) Then

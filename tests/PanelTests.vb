@@ -150,6 +150,18 @@ Public Class PanelTests
             Assert.Null(UtilityMgr.GetCustomData("SNQTY"))
             Assert.Null(UnitMgr.GetUnit("P003"))
         End Using
+        ' The second of three panels fails on an existing board; a count of 1 entered then builds one panel.
+        Using d = Start("PGEN", xml:=Data.Replace("<unit serial='SP1'", "<unit serial='A003' part='BRD-A'/><unit serial='SP1'"))
+            d.Enter("txtNoSN", "3")
+            d.Enter("cboMachineID", "M1")
+            d.Pump(500)
+            Assert.Equal(0, UnitMgr.GetUnit("P002").GetChildren().Count)
+            d.Enter("txtNoSN", "1")
+            d.Pump(1000)
+            AssertBoards(UnitMgr.GetUnit("P003"), "A005", "A006", "B002")
+            Assert.Null(UnitMgr.GetUnit("P004"))
+            Assert.IsType(Of frmPGenSN)(d.Form)
+        End Using
     End Sub
 
     <Fact>
@@ -183,6 +195,16 @@ Public Class PanelTests
             Assert.Null(UnitMgr.GetUnit("P005"))
             Assert.IsType(Of frmPGenSN)(d.Form)
         End Using
+        ' Yes on P001, then No on P002 as well: the run stops, no boards on either.
+        Using d = Start("PGEN", xml:=Data.Replace("<unit serial='SP1'", "<unit serial='P001' part='PNL-1'/><unit serial='P002' part='PNL-1'/><unit serial='SP1'"))
+            d.Answers.Enqueue("Yes")
+            d.Answers.Enqueue("No")
+            d.Enter("txtNoSN", "1")
+            d.Pump(500)
+            Assert.Equal(0, UnitMgr.GetUnit("P002").GetChildren().Count)
+            Assert.Null(UnitMgr.GetUnit("A001"))
+            Assert.IsType(Of frmPGenSN)(d.Form)
+        End Using
     End Sub
 
     <Fact>
@@ -206,6 +228,12 @@ Public Class PanelTests
             d.Pump()
             Assert.Equal(1000086, d.LastError)
             Assert.IsType(Of frmPN)(d.Form)
+        End Using
+        ' A panel serial format that is not defined: the error is shown and no panel is made.
+        Using d = Start("PGEN", xml:=Data.Replace("name='SNFORMAT' value='P'", "name='SNFORMAT' value='X'"))
+            d.Enter("txtNoSN", "1")
+            Assert.StartsWith("The serial number format 'X'", ErrorMessage_Form.frmErrorMessage.LastMessage)
+            Assert.Null(UnitMgr.GetUnit("A001"))
         End Using
     End Sub
 
@@ -242,6 +270,16 @@ Public Class PanelTests
             Assert.IsType(Of frmMPGenSN)(d.Form)
             Assert.True(d.Form.Visible)
             Assert.Null(UtilityMgr.GetCustomData("SNQTY"))
+        End Using
+        ' The second of three units exists; a count of 1 entered then makes one unit.
+        Using d = Start("MPGEN", xml:=Data.Replace("<unit serial='SP1'", "<unit serial='U002' part='PNL-1'/><unit serial='SP1'"))
+            d.Enter("txtNoSN", "3")
+            d.Pump(1000)
+            d.Enter("txtNoSN", "1")
+            d.Pump(1000)
+            Assert.NotNull(UnitMgr.GetUnit("U003"))
+            Assert.Null(UnitMgr.GetUnit("U004"))
+            Assert.IsType(Of frmMPGenSN)(d.Form)
         End Using
     End Sub
 
