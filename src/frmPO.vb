@@ -313,6 +313,8 @@ Namespace Input
 #Region "Get Filters Setting"
 
         Private Sub DisposeObject()
+            RemoveHandler Me.cboPONumber.KeyUp, AddressOf AutoCompleteCombo_KeyUp
+            RemoveHandler Me.cboPONumber.Leave, AddressOf AutoCompleteCombo_Leave
         End Sub
 
         Private Sub GetSetting()

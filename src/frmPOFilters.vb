@@ -650,7 +650,8 @@ Public Class frmPOFilters
                 ' The field combo is found by the name built in cmdAddFilter, so a restored box
                 ' must keep its original Name.
                 Dim ControlBox As ComboBox = PortedControl.Controls(PortedControl.Name & "_cboFilterBox")
-                ' The save removed this handler, so it is attached again here.
+                ' The dialog that kept these boxes took its handlers off them when it closed, so
+                ' this dialog's are attached here.
                 AddHandler PortedControl.DoubleClick, AddressOf DeleteGroupBox_DoubleClick
                 AddHandler ControlBox.SelectedIndexChanged, AddressOf cboSelectionChanged
             End If
@@ -668,13 +669,28 @@ Public Class frmPOFilters
         Me.Close() 'Exit the form
     End Sub
 
+    ''' <summary>
+    ''' The controls in FilterList outlive this dialog, however it closes, so its handlers are
+    ''' taken off them here; the next dialog's Load attaches its own.
+    ''' </summary>
+    Private Sub frmPOFilters_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        For Each PortedControl As Control In FilterList
+            If TypeOf PortedControl Is GroupBox Then
+                Dim ControlBox As ComboBox = PortedControl.Controls(PortedControl.Name & "_cboFilterBox")
+                RemoveHandler PortedControl.DoubleClick, AddressOf DeleteGroupBox_DoubleClick
+                RemoveHandler ControlBox.SelectedIndexChanged, AddressOf cboSelectionChanged
+            End If
+        Next
+    End Sub
+
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         Dim FilterString As String = String.Empty
         Dim FilterField As String = String.Empty
         Dim FilterValue As String = String.Empty
         Dim FilterOperand As String = String.Empty
 
-        FilterList.Clear() 'Clear the shared FilterList collection to house our new filters
+        ' The filters go into FilterList only once every check below has passed.
+        Dim NewFilters As New List(Of Control)
 
         ' Controls are read in flow order (box, join, box, ...), and the SQL text is built in that
         ' same order.
@@ -689,17 +705,14 @@ Public Class frmPOFilters
                     ' Find(...)(0) relies on that.
                     FilterOperand = ListedItemText(CType(.Controls.Find(.Name & "_Operand", True)(0), ComboBox))
                     If FilterOperand Is Nothing Then MessageBox.Show("Please select a comparison from the list!", "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error) : Exit Sub
-                    ' Boxes handed to FilterList lose their delete handler here; Load attaches it
-                    ' again when they are restored.
-                    RemoveHandler .DoubleClick, AddressOf DeleteGroupBox_DoubleClick
-                    FilterList.Add(control) 'Add our control to the shared FilterList collection
+                    NewFilters.Add(control)
                     ' Tag holds the column expression set in cboSelectionChanged, and it goes into
                     ' the SQL as is.
                     FilterField = .Tag
 
                     If TypeOf .Controls.Find(.Name & "_ValueList", True)(0) Is DateTimePicker Then
                         ' Only the picker's date is used; its time portion is dropped.
-                        FilterValue = "'" & CType(.Controls.Find(.Name & "_ValueList", True)(0), DateTimePicker).Value.ToString("yyyy/MM/dd") & "'"
+                        FilterValue = "'" & CType(.Controls.Find(.Name & "_ValueList", True)(0), DateTimePicker).Value.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture) & "'"
                         ' SQL Server style 111 renders the column as year/month/day text, which is
                         ' compared with the value formatted above. Only the date part takes part,
                         ' so the time of day is ignored. Because both strings are year-first, <,
@@ -748,16 +761,19 @@ Public Class frmPOFilters
                     Dim JoinText As String = ListedItemText(CType(control, ComboBox))
                     If JoinText Is Nothing Then MessageBox.Show("Please select AND or OR from the list!", "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error) : Exit Sub
                     RemoveHandler .SelectedIndexChanged, AddressOf cboSelectionChanged
-                    FilterList.Add(control) 'Add our control to the shared FilterList collection
+                    NewFilters.Add(control)
                     ' A join is appended only after some condition exists, so a join ahead of the
                     ' first box adds nothing.
                     If FilterString <> String.Empty Then FilterString = FilterString & " " & JoinText
                 End With
             End If
         Next
+        FilterList.Clear() 'Clear the shared FilterList collection to house our new filters
+        FilterList.AddRange(NewFilters)
         ' Closes the parenthesis opened by the first box. The AND/OR joins between boxes stay
-        ' grouped, and the line condition applies to the whole group.
-        If FilterString <> "" Then FilterString = FilterString & ") AND "
+        ' grouped, and the line condition applies to the whole group. With no box, the line
+        ' condition alone follows WHERE.
+        If FilterString <> "" Then FilterString = FilterString & ") AND " Else FilterString = "WHERE "
         ' The line condition is always appended, so results never leave the line set through
         ' SetLineID. Two boxes give, for example, "WHERE (PO.UOM = 'EA' OR Part.PartNumber LIKE
         ' 'A%') AND  LO.LINEID = 3".

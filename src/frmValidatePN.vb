@@ -284,11 +284,11 @@ Public Class frmValidatePN
             Dim _PartFamily As PartFamily
             Dim _PartCollection As PartCollection
 
-            _PartFamily = CType(cboPNFamily.ItemData(cboPNFamily.SelectedIndex), PartFamily)
-
             If cboPNFamily.SelectedIndex = -1 Then
                 Exit Try
             End If
+
+            _PartFamily = CType(cboPNFamily.ItemData(cboPNFamily.SelectedIndex), PartFamily)
             _PartCollection = _PartFamily.GetParts
             cboPN.Items.Clear()
 

@@ -160,13 +160,31 @@ Public Class POFormsTests
                     Criterion(dlg, "Creation Time", ">=", #1/9/2025#)
                     Press(dlg, "cmdAddFilter")
                     Criterion(dlg, "Order Quantity", ">", "9")
-                    Press(dlg, "cmdSave")
+                    ' Applied where the date separator is "." and not "/".
+                    Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+                    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                    Try
+                        Press(dlg, "cmdSave")
+                    Finally
+                        Threading.Thread.CurrentThread.CurrentCulture = culture
+                    End Try
                 End Sub)
             ' (CTL-1* and CLOSED) or (created on 2025-01-09 or later and more than 9), on line 1 only.
             Assert.Equal({"PO-3", "PO-4"}, Orders(d).OrderBy(Function(o) o))
             WithDialog(Of frmPOFilters)(d, Sub() d.Click("cmdFilter"),
                 Sub(dlg)
                     Assert.Equal(7, Panel(dlg).Controls.Count)
+                    Press(dlg, "cmdAddFilter")
+                    Press(dlg, "cmdSave")
+                    Assert.Equal(1, s_Boxes) ' the new box has no field
+                    Press(dlg, "cmdDiscard")
+                End Sub)
+            ' The filters applied last come back once more, and a double-click deletes a box of them.
+            WithDialog(Of frmPOFilters)(d, Sub() d.Click("cmdFilter"),
+                Sub(dlg)
+                    Assert.Equal(7, Panel(dlg).Controls.Count)
+                    DoubleClick(Panel(dlg).Controls(0))
+                    Assert.Equal(5, Panel(dlg).Controls.Count)
                     Press(dlg, "cmdDiscard")
                 End Sub)
             Assert.Equal({"PO-3", "PO-4"}, Orders(d).OrderBy(Function(o) o))
@@ -176,7 +194,7 @@ Public Class POFormsTests
     End Sub
 
     <Fact>
-    Public Sub IncompleteFilter_IsStoppedByItsChecks_ClearAndCancelLeaveTheList()
+    Public Sub IncompleteFilter_IsStoppedByItsChecks_AndAnEmptyPanelAppliesNoFilter()
         Using d As New StationDriver(Data, "PO")
             WithDialog(Of frmPOFilters)(d, Sub() d.Click("cmdFilter"),
                 Sub(dlg)
@@ -196,9 +214,12 @@ Public Class POFormsTests
                     Press(dlg, "cmdSave")
                     Assert.Equal(3, s_Boxes) ' an operand not in the list
                     Assert.True(dlg.Visible)
+                    DoubleClick(first) ' the stopped Apply left the boxes deletable
+                    Assert.Equal(1, Panel(dlg).Controls.Count)
                     Press(dlg, "cmdClear")
                     Assert.Equal(0, Panel(dlg).Controls.Count)
-                    Press(dlg, "cmdDiscard")
+                    Press(dlg, "cmdSave")
+                    Assert.Equal(3, s_Boxes) ' no filter and no error
                 End Sub)
             Assert.Equal({"PO-1", "PO-2", "PO-3"}, Orders(d))
         End Using
@@ -322,6 +343,10 @@ Public Class POFormsTests
         Dim ctl = Find(Of Control)(f, name)
         ctl.Text = text
         d.Key(ctl, ChrW(13))
+    End Sub
+
+    Private Shared Sub DoubleClick(ByVal c As Control)
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
     Private Shared Function Panel(ByVal f As Form) As FlowLayoutPanel
