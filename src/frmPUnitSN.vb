@@ -1149,7 +1149,7 @@ Partial Public Class frmPUnitSN
 
                                     MyBase.Unit = m_PanelSerialNumber
                                     MyBase.Part = MyBase.Unit.Part
-                                    UtilityMgr.AddCustomData("UNIT", m_objUnit)
+                                    UtilityMgr.AddCustomData("UNIT", MyBase.Unit)
                                     UtilityMgr.AddCustomData("SNTYPE", m_SNType)
                                     ' Panel and builder state are cleared before leaving, so the
                                     ' next panel starts empty.
@@ -1314,7 +1314,8 @@ Partial Public Class frmPUnitSN
     ''' <summary>
     ''' Builds the panel over several scans. The return value is the reverse of a success flag. True
     ''' means stay on this form, either to wait for more boards or after a rejected scan. False
-    ''' means the builder was filled or depanelized below, or an exception set m_booSPPanelError.
+    ''' means the builder was filled or depanelized below, or an exception or a retrieval scan
+    ''' that fails the board pattern set m_booSPPanelError.
     ''' With PANELTYPE "Scan Panel SN" and GETPANELBOARDTYPE TRUE, the scan is the panel and every
     ''' board is generated in one step. With GETPANELBOARDTYPE FALSE, the first scan is the panel
     ''' and each later scan is one board. With any other PANELTYPE, only boards are scanned.
@@ -1398,13 +1399,15 @@ Partial Public Class frmPUnitSN
                 End If
             ElseIf m_CreatePanel = "FALSE" Then
                 ' Panel-or-board retrieval: after the pattern check CreatePanel stays False, so
-                ' the depanelize step below runs on this same scan.
+                ' the depanelize step below runs on this same scan. A rejected SN sets the error
+                ' flag, so the caller starts the form afresh.
                 If IsFillPanel And m_RetrieveAllCreatedBoards Then
                     If Not MyBase.ProductionOrder Is Nothing Then
                         m_PanelBuilder.ProductionOrder = MyBase.ProductionOrder
                     End If
                     If Not CheckBoardPattern(txtUnitSN.Text, m_CurrentPart) Then 'false
                         m_oErrForm.RaiseError(1000038, m_UnitSN, "frmPUnitSN::CreatePanel")
+                        m_booSPPanelError = True
                         Exit Function
                     Else
                         CreatePanel = False
@@ -1428,10 +1431,10 @@ Partial Public Class frmPUnitSN
                         Exit Function
                     Else
                         If m_AutoGenBoardsByScanInBoard And IsFillPanel Then
-                            ' The return value of OnlyScanChildNGenBoard is not read. CreatePanel
-                            ' therefore keeps the False set at the top, and the depanelize step
-                            ' below runs on this same scan.
-                            OnlyScanChildNGenBoard()
+                            ' On success the depanelize step below runs on this same scan. After an
+                            ' error the builder is gone, so the next scan starts afresh.
+                            CreatePanel = OnlyScanChildNGenBoard()
+                            If CreatePanel Then ResetFormVariable() : ShowSubForm()
                         Else
                             If Not ValidateBoardSN(1) Then
                                 CreatePanel = True
@@ -1973,6 +1976,7 @@ Partial Public Class frmPUnitSN
             m_BottomPanelSN = ""
             m_PanelBoardSideInfo = ""
             m_CrossBoardSeq = ""
+            m_NumOfCrossBoard = 0
             m_NumberOfBoardsNeedToCreate = 0
             lstBoardSN.Items.Clear()
             m_MinusProductionStartQty = False

@@ -37,6 +37,7 @@ Public Class PUnitSNTests
         Station("DEPSCAN", False, Scan, SP, "GETPANELBOARDTYPE=FALSE", "FILLPANEL=TRUE") &
         Station("DEPONLY", False, Only, "FILLPANEL=TRUE") &
         Station("TB", False, Gen.Replace("<value>2</value>", "<value>4</value>"), SP, "GETPANELBOARDTYPE=TRUE", "FILLPANEL=TRUE", "PanelConsumptionVeri=TRUE", "BlockContainedMU=TRUE") &
+        Station("DEPGEN", False, Gen.Replace("'Scan", "'m_Scan"), "FILLPANEL=TRUE", "GETBOARDTYPE=TRUE") &
         Station("GET", False, "", "FILLPANEL=TRUE", "SCANPANELORBOARD=TRUE") & "
   <family name='Panels' status='ACTIVE'>
     <part number='PNL' revision='A' status='ACTIVE'><detail key='BoardQty' value='2'/></part>
@@ -52,7 +53,9 @@ Public Class PUnitSNTests
   <unit serial='P-1' part='PNL' revision='A'/>
   <unit serial='P-2' part='PNL' revision='A'/>
   <unit serial='P-X' part='PNL' revision='A'><detail key='CrossBoardSeq' value='2,'/></unit>
-  <unit serial='P-4' part='PNL4' revision='A'/>
+  <unit serial='P-4' part='PNL4' revision='A'><detail key='CrossBoardSeq' value='2,'/></unit>
+  <unit serial='Q-5' part='PNL4' revision='A'/>
+  <unit serial='B-5A' part='BRD' revision='A' panel='Q-5'/>
   <unit serial='P-BOX' part='PNL' revision='A' package='BOX-1'/>
   <unit serial='P-R' part='PNL' revision='A' nextstation='ELSEWHERE'/>
   <unit serial='P-F' part='PNL' revision='A'/>
@@ -116,6 +119,7 @@ Public Class PUnitSNTests
             Assert.IsType(Of frmPUnitSN)(d.Form)
             d.Enter("txtUnitSN", "B-72")
             Assert.Equal("P-NEW", d.Form.Unit.SerialNumber)
+            Assert.Same(d.Form.Unit, UtilityMgr.GetCustomData("UNIT"))
             Assert.Equal({"B-71", "B-72"}, Children("P-NEW"))
         End Using
     End Sub
@@ -193,7 +197,7 @@ Public Class PUnitSNTests
             d.Enter("txtUnitSN", "P-4")
             Assert.Equal(1000224, d.LastError)
             Assert.Empty(Children("P-4"))
-            ' The next panel starts afresh.
+            ' The next panel starts afresh, without P-4's cross board.
             d.Enter("txtUnitSN", "P-1")
             Assert.Equal({"B-001", "B-002"}, Children("P-1"))
         End Using
@@ -233,6 +237,19 @@ Public Class PUnitSNTests
             Assert.Equal("P-H", d.Form.Unit.SerialNumber)
             Assert.Equal({"B-H1", "B-H2"}, Children("P-H"))
             Assert.Equal({"B-H1", "B-H2"}, Serials("PRINTPANELSERIALNUMBER"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DepanelizeByOneBoard_TheOthersAreGenerated()
+        Using d = Driver("DEPGEN")
+            ' Q-5 needs 4 boards, more than the 2 configured: refused, and the form starts afresh.
+            d.Enter("txtUnitSN", "B-5A")
+            Assert.Equal(1000226, d.LastError)
+            Assert.IsType(Of frmPUnitSN)(d.Form)
+            d.Enter("txtUnitSN", "B-H1")
+            Assert.Equal("P-H", d.Form.Unit.SerialNumber)
+            Assert.Equal({"B-H1", "B-001"}, Children("P-H"))
         End Using
     End Sub
 
@@ -285,6 +302,9 @@ Public Class PUnitSNTests
             Assert.Equal(1000227, d.LastError)
             d.Enter("txtUnitSN", "P-1")
             Assert.Equal(1000228, d.LastError)
+            d.Enter("txtUnitSN", "Q-5")
+            Assert.Equal(1000038, d.LastError)
+            Assert.IsType(Of frmPUnitSN)(d.Form)
             d.Enter("txtUnitSN", "B-F2")
             Assert.Equal("P-F", d.Form.Unit.SerialNumber)
             Assert.Equal({"B-F1", "B-F2"}, Serials("PRINTPANELSERIALNUMBER"))
