@@ -1458,10 +1458,10 @@ Partial Public Class frmPUnitSN
                     ' through unchanged.
                     unitColl = UnitMgr.FillPanel(m_PanelBuilder, False, IIf(m_StartToPO.ToString.ToUpper = "TRUE", True, False), IsFillPanel)
                 End If
-                ' An empty result returns False with the error flag cleared, so the caller takes
-                ' the non-error path, and PRINTPANELSERIALNUMBER is not set for this panel.
+                ' An empty result returns False with the error flag set, so the caller starts the
+                ' form afresh, and PRINTPANELSERIALNUMBER is not set for this panel.
                 If unitColl.Count <= 0 Then
-                    m_booSPPanelError = False
+                    m_booSPPanelError = True
                     Return False
                 End If
                 UtilityMgr.AddCustomData("PRINTPANELSERIALNUMBER", unitColl)
@@ -1564,6 +1564,8 @@ Partial Public Class frmPUnitSN
                                 m_BoardCountingHT.Remove(m_BoardPartHT.Item(i) + m_PanelPartRevisionHT.Item(i) + m_PanelUnitDetailHT.Item(i) + m_PanelUnitDetailFieldHT.Item(i))
                                 m_BoardCountingHT.Add((m_BoardPartHT.Item(i) + m_PanelPartRevisionHT.Item(i) + m_PanelUnitDetailHT.Item(i) + m_PanelUnitDetailFieldHT.Item(i)), ScanCounter)
                                 ValidateBoardSN(2)
+                                ' No rescan can fit this panel: the form starts afresh for the next one.
+                                ResetFormVariable() : ShowSubForm()
                                 Return True
                             Else
                                 m_TopPanelSN = m_PanelBuilder.Panel.SerialNumber
@@ -1752,6 +1754,8 @@ Partial Public Class frmPUnitSN
                                 m_BoardCountingHT.Remove(m_BoardPartHT.Item(i) + m_PanelPartRevisionHT.Item(i) + m_PanelUnitDetailHT.Item(i) + m_PanelUnitDetailFieldHT.Item(i))
                                 m_BoardCountingHT.Add((m_BoardPartHT.Item(i) + m_PanelPartRevisionHT.Item(i) + m_PanelUnitDetailHT.Item(i) + m_PanelUnitDetailFieldHT.Item(i)), ScanCounter)
                                 ValidateBoardSN(2)
+                                ' No rescan can fit this panel: the form starts afresh for the next one.
+                                ResetFormVariable() : ShowSubForm()
                                 Return True
                             Else
                                 Dim objUnitPanel As Unit = UnitMgr.GetPanel(m_CurrentBoardSerialNumberAL(0).ToString)

@@ -200,6 +200,13 @@ Public Class PUnitSNTests
             ' The next panel starts afresh, without P-4's cross board.
             d.Enter("txtUnitSN", "P-1")
             Assert.Equal({"B-001", "B-002"}, Children("P-1"))
+            ' A board serial taken already: the depanelize fails and P-2 is not handed on.
+            d.Form.ReloadDefaultTaskGroup()
+            d.Pump()
+            UnitMgr.CreateUnit("B-003", "SerialNumber", PartMgr.GetPart("BRD", "A"), Nothing)
+            d.Enter("txtUnitSN", "P-2")
+            Assert.IsType(Of frmPUnitSN)(d.Form)
+            Assert.Empty(Children("P-2"))
         End Using
     End Sub
 
@@ -216,8 +223,7 @@ Public Class PUnitSNTests
             Assert.Equal(1000226, d.LastError)
             Assert.IsType(Of frmPUnitSN)(d.Form)
             Assert.Empty(Children("P-4"))
-        End Using
-        Using d = Driver("DEPSCAN")
+            ' No rescan can fit P-4: the form starts afresh for the next panel.
             d.Enter("txtUnitSN", "P-2")
             d.Enter("txtUnitSN", "B-21")
             d.Enter("txtUnitSN", "B-22")
@@ -232,6 +238,10 @@ Public Class PUnitSNTests
         Using d = Driver("DEPONLY")
             d.Enter("txtUnitSN", "B-99")
             Assert.Equal(1000184, d.LastError)
+            ' Q-5 needs more boards than configured: refused, and the form starts afresh.
+            d.Enter("txtUnitSN", "B-5A")
+            d.Enter("txtUnitSN", "B-77")
+            Assert.Equal(1000226, d.LastError)
             d.Enter("txtUnitSN", "B-H1")
             d.Enter("txtUnitSN", "B-H2")
             Assert.Equal("P-H", d.Form.Unit.SerialNumber)
