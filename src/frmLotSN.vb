@@ -241,8 +241,8 @@ Partial Public Class frmLotSN
             oOpenAuditLots = TestMgr.GetOpenAuditLots()
             If m_LotType.ToUpper = "TRUE" Then
                 iNo = oOpenAuditLots.Count()
-                ' With zero or one open lot nothing is added, so the empty-list path below runs.
-                If iNo > 1 Then
+                ' Only the last open lot is added; with none, the empty-list path below runs.
+                If iNo >= 1 Then
                     oAuditLot = oOpenAuditLots(iNo)
                     If Not oAuditLot Is Nothing Then
                         cboLotSN.Items.Add(oAuditLot.Description)

@@ -49,7 +49,9 @@ Public Class frmMachine
         Dim currentMachine As FlexFlow.Machine
 
         DisposeObject()
+        RemoveHandler cboMachineID.KeyUp, AddressOf AutoCompleteCombo_KeyUp
         AddHandler cboMachineID.KeyUp, AddressOf AutoCompleteCombo_KeyUp
+        RemoveHandler cboMachineID.Leave, AddressOf AutoCompleteCombo_Leave
         AddHandler cboMachineID.Leave, AddressOf AutoCompleteCombo_Leave
         ' The reset flag is stored before the early exit, so it is refreshed even when a machine
         ' is already set. The match ignores case, and any value other than TRUE stores FALSE.

@@ -30,7 +30,9 @@ Public Class frmMultiPackGenSN
     ''' </summary>
     Private Sub frmGenSN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
+            RemoveHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
             AddHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
+            RemoveHandler cboPackageSN.Leave, AddressOf AutoCompleteCombo_Leave
             AddHandler cboPackageSN.Leave, AddressOf AutoCompleteCombo_Leave
 
             SetLanguage()
@@ -71,10 +73,10 @@ Public Class frmMultiPackGenSN
             Me.m_ReuseSN = UCase(Me.Task.GetSetting("REUSESN"))
             Me.m_ReUseSNByStation = UCase(Me.Task.GetSetting("REUSESNBYSTATION"))
             Me.m_SNFormat = Me.Task.GetSetting("SNFORMAT")
-            Me.m_PackageLevel = UCase(Me.Task.GetSetting("PACKAGELEVEL"))
+            If IsNumeric(Me.Task.GetSetting("PACKAGELEVEL")) Then Me.m_PackageLevel = UCase(Me.Task.GetSetting("PACKAGELEVEL"))
             Me.m_AutoGenerateSN = Me.Task.GetSetting("AUTOGENERATESN")
 
-            If Not IsNumeric(Me.m_PackageLevel) Then Me.m_PackageLevel = 1
+            If Not IsNumeric(Me.Task.GetSetting("PACKAGELEVEL")) Then Me.m_PackageLevel = 1
             ' Empty reuse settings become "FALSE", so the later checks against "TRUE" read them as
             ' off.
             If m_ReuseSN = "" Then m_ReuseSN = "FALSE"
@@ -575,7 +577,13 @@ Public Class frmMultiPackGenSN
 
             If Trim(UCase(Me.cmdOpenOK.Text)) = Trim(UCase(FlexFlow.ConfigurationMgr.GetLabelTextFromCode(1200130))) Then
                 ' 2)check access group
-                If CheckAccess() = False Then Exit Sub
+                If CheckAccess() = False Then
+                    ' Access refused: the generate panel comes back, so the pallet box is out of reach.
+                    pnlOpenPack.Visible = False
+                    pnlGenSN.Visible = True
+                    pnlGenSN.BringToFront()
+                    Exit Sub
+                End If
                 cboPalletSN.Items.Clear()
                 ' The open list always uses level 2, whatever the configured level is.
                 m_PackageLevel = 2

@@ -98,9 +98,8 @@ Public Class frmMultiPackSN
 
     Private Sub GetGlobalSetting()
         Try
-            ' A value that cannot convert to Integer throws here, and m_PackageLevel keeps the 1
-            ' set by DisposeObject.
-            m_PackageLevel = Task.GetSetting("PACKAGELEVEL")
+            ' A blank or non-numeric value leaves m_PackageLevel at the 1 set by DisposeObject.
+            If IsNumeric(Task.GetSetting("PACKAGELEVEL")) Then m_PackageLevel = Task.GetSetting("PACKAGELEVEL")
             m_CommandPrompt = UCase(FlexFlow.ConfigurationMgr.GetStationConfigSetting("COMMANDPROMPT"))
 
         Catch FFEx As FFException
@@ -113,7 +112,9 @@ Public Class frmMultiPackSN
 
     Private Sub frmPackageSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
+            RemoveHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
             AddHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
+            RemoveHandler cboPackageSN.Leave, AddressOf AutoCompleteCombo_Leave
             AddHandler cboPackageSN.Leave, AddressOf AutoCompleteCombo_Leave
 
             SetLanguage()
@@ -516,9 +517,9 @@ Public Class frmMultiPackSN
                                 End If
 
                             Else
-                                m_PackageLevel = Task.GetSetting("PACKAGELEVEL")
+                                If IsNumeric(Task.GetSetting("PACKAGELEVEL")) Then m_PackageLevel = Task.GetSetting("PACKAGELEVEL")
 
-                                If Not (IsNumeric(m_PackageLevel)) Then
+                                If Not (IsNumeric(Task.GetSetting("PACKAGELEVEL"))) Then
                                     m_PackageLevel = 1
                                 End If
 
@@ -621,6 +622,10 @@ Public Class frmMultiPackSN
 
                 Else
                     'timeout
+                    ' Access refused: the package box comes back in front, as at the first stage.
+                    cboPalletSN.SendToBack()
+                    cboPackageSN.BringToFront()
+                    cboPackageSN.Focus()
                     Exit Sub
                 End If
             Else

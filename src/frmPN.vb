@@ -24,10 +24,14 @@ Public Class frmPN
 #End Region
 
     Private Sub frmPN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        RemoveHandler cboPNFamily.KeyUp, AddressOf AutoCompleteCombo_KeyUp
         AddHandler cboPNFamily.KeyUp, AddressOf AutoCompleteCombo_KeyUp
+        RemoveHandler cboPNFamily.Leave, AddressOf AutoCompleteCombo_Leave
         AddHandler cboPNFamily.Leave, AddressOf AutoCompleteCombo_Leave
 
+        RemoveHandler cboPN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
         AddHandler cboPN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
+        RemoveHandler cboPN.Leave, AddressOf AutoCompleteCombo_Leave
         AddHandler cboPN.Leave, AddressOf AutoCompleteCombo_Leave
 
         cboPNFamily.Focus()

@@ -117,7 +117,7 @@ Public Class frmPackageSN
             m_CheckPartStatus = UCase(task.GetSetting("CHECKPARTSTATUS"))
             m_CheckPOStatus = UCase(task.GetSetting("CHECKPOSTATUS"))
             m_CheckUnitStatus = UCase(task.GetSetting("CHECKUNITSTATUS"))
-            m_PackageLevel = UCase(task.GetSetting("PACKAGELEVEL"))
+            If IsNumeric(task.GetSetting("PACKAGELEVEL")) Then m_PackageLevel = UCase(task.GetSetting("PACKAGELEVEL"))
 
             ' COMMANDPROMPT "TRUE" hides and disables the Open Box button when the form loads.
             m_CommandPrompt = UCase(FlexFlow.ConfigurationMgr.GetStationConfigSetting("COMMANDPROMPT"))
@@ -193,7 +193,9 @@ Public Class frmPackageSN
     Private Sub frmPackageSN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             ' ShowSubForm calls this routine directly after showing the base form.
+            RemoveHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
             AddHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp     ' AutoComplete Function
+            RemoveHandler cboPackageSN.Leave, AddressOf AutoCompleteCombo_Leave
             AddHandler cboPackageSN.Leave, AddressOf AutoCompleteCombo_Leave     ' AutoComplete Function
 
             Call SetLanguage()

@@ -48,7 +48,9 @@ Partial Public Class frmRMA
 		Try
 			DisposeObject()
 
+			RemoveHandler cboRMANumber.KeyUp, AddressOf modMain.AutoCompleteCombo_KeyUp
 			AddHandler cboRMANumber.KeyUp, AddressOf modMain.AutoCompleteCombo_KeyUp
+			RemoveHandler cboRMANumber.Leave, AddressOf modMain.AutoCompleteCombo_Leave
 			AddHandler cboRMANumber.Leave, AddressOf modMain.AutoCompleteCombo_Leave
 
 			' A missing or non-TRUE value hides the reset button.

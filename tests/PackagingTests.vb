@@ -81,6 +81,27 @@ Public Class PackagingTests
     </task>
     <task form='Input.frmMachine'/>
   </station>
+  <station name='NOLEVEL' line='1' employee='operator'>
+    <config name='CHECKLINE' value='True'/>
+    <task form='Input.frmPackageSN'>
+      <setting name='CHECKPKGSTATUS' value='FALSE'/>
+      <collection name='PACKAGESNPATTERN'><value>BX-####</value></collection>
+    </task>
+    <task form='Input.frmMachine'/>
+  </station>
+  <station name='MULTINOLEVEL' line='1' employee='operator'>
+    <task form='Input.frmMultiPackSN'>
+      <collection name='PACKAGESNPATTERN'><value>BX-####</value></collection>
+    </task>
+    <task form='Input.frmMachine'/>
+  </station>
+  <station name='GENNOLEVEL' line='1' employee='operator'>
+    <task form='Input.frmMultiPackGenSN'>
+      <setting name='AUTOGENERATESN' value='TRUE'/>
+      <setting name='SNFORMAT' value='BOX'/>
+    </task>
+    <task form='Input.frmMachine'/>
+  </station>
   <machine description='SMT-01'/>
   <format name='BOX' prefix='BX-' digits='4' next='5001'/>
   <format name='PAL' prefix='PL-' digits='4' next='5001'/>
@@ -119,6 +140,10 @@ Public Class PackagingTests
         Dim form = CType(UtilityMgr.GetCustomData("frmPackInfor"), Form)
         Return CType(form.Controls.Find("lstInfo", True)(0), ListBox).Items.Cast(Of String).ToArray()
     End Function
+
+    Private Shared Sub KeyUp(ByVal ctl As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, {New KeyEventArgs(key)})
+    End Sub
 
     Private Shared Sub OpenBoxAsSupervisor(ByVal d As StationDriver, ByVal button As String)
         d.Answers.Enqueue("supervisor/sup")
@@ -161,6 +186,13 @@ Public Class PackagingTests
             Assert.Equal("BX-0001", Held("1"))
             Assert.Equal("TRUE", UtilityMgr.GetCustomData("PackedDetail"))
         End Using
+        ' With no level set the task packs boxes, and its status checks still apply.
+        Using d As New StationDriver(Data, "NOLEVEL")
+            d.Enter("cboPackageSN", "BX-0002")
+            Assert.Equal(1000045, d.LastError)
+            d.Enter("cboPackageSN", "BX-0001")
+            Assert.Equal("BX-0001", Held("1"))
+        End Using
     End Sub
 
     <Fact>
@@ -196,6 +228,8 @@ Public Class PackagingTests
     <Fact>
     Public Sub PackageSN_OpenBox_LoginListsPreviewsAndTakesTheBoxWithItsInfoPanel()
         Using d As New StationDriver(Data, "BOX")
+            ' The host shows the form again for the next package.
+            d.Form.ShowSubForm()
             d.Answers.Enqueue("Cancel")
             d.Click("cmdOpenBox")
             Assert.Equal(1000006, d.LastError)
@@ -204,7 +238,11 @@ Public Class PackagingTests
             Assert.Equal(1000007, d.LastError)
             OpenBoxAsSupervisor(d, "cmdOpenBox")
             ' Open boxes of this line only (CHECKLINE).
-            Assert.Equal({"BX-0001", "BX-0102"}, d.Control(Of ComboBox)("cboPackageSN").Items.Cast(Of String))
+            Dim cbo = d.Control(Of ComboBox)("cboPackageSN")
+            Assert.Equal({"BX-0001", "BX-0102"}, cbo.Items.Cast(Of String))
+            cbo.Text = "BX-01"
+            KeyUp(cbo, Keys.D1)
+            Assert.Equal("02", cbo.SelectedText)
             d.Choose("cboPackageSN", "BX-0001")
             Assert.Equal({"U1", "U2"}, d.Control(Of ListBox)("lsbPackedUnit").Items.Cast(Of String))
             Assert.EndsWith("    2", d.Control(Of Label)("lblPackedQty").Text)
@@ -272,6 +310,13 @@ Public Class PackagingTests
             Assert.Equal({1, 2}, {PackageMgr.GetPackage("BX-3001").Stage, PackageMgr.GetPackage("PL-3001").Stage})
             Assert.Equal(2, UtilityMgr.GetCustomData("MULTIPACKLEVEL"))
         End Using
+        ' With no level set a new serial is a box.
+        Using d As New StationDriver(Data, "MULTINOLEVEL")
+            d.Enter("cboPackageSN", "BX-3001")
+            Assert.IsType(Of frmMachine)(d.Form)
+            Assert.Equal(1, PackageMgr.GetPackage("BX-3001").Stage)
+            Assert.Equal("BX-3001", Held("1"))
+        End Using
     End Sub
 
     <Fact>
@@ -293,6 +338,12 @@ Public Class PackagingTests
     <Fact>
     Public Sub MultiPackSN_OpenBox_TakesAnOpenPalletAndGoesOnInItsOpenBox()
         Using d As New StationDriver(Data, "MULTI")
+            ' A refused login puts the box back in front: a pallet typed then is no box serial.
+            d.Answers.Enqueue("Cancel")
+            d.Click("cmdOpenBox")
+            d.Enter(d.Control(Of Control)("cboPackageSN").Parent.Controls(0).Name, "PL-0001")
+            Assert.Equal(1000038, d.LastError)
+            Assert.Null(Held("2"))
             OpenBoxAsSupervisor(d, "cmdOpenBox")
             Assert.Equal({"PL-0001", "PL-0002"}, d.Control(Of ComboBox)("cboPalletSN").Items.Cast(Of String))
             d.Choose("cboPalletSN", "PL-0001")
@@ -325,11 +376,21 @@ Public Class PackagingTests
             Assert.Equal("BX-5001", UtilityMgr.GetCustomData("PACKLEVEL1"))
             Assert.NotNull(UtilityMgr.GetCustomData("AUTOGENERATESN"))
         End Using
+        ' With no level set the auto task generates a box.
+        Using d As New StationDriver(Data, "GENNOLEVEL")
+            Assert.IsType(Of frmMachine)(d.Form)
+            Assert.Equal(1, PackageMgr.GetPackage("BX-5001").Stage)
+            Assert.Equal("BX-5001", Held("1"))
+        End Using
     End Sub
 
     <Fact>
     Public Sub MultiPackGenSN_OpenBox_TakesAnOpenPalletWithBothLevelsOnTheInfoPanel()
         Using d As New StationDriver(Data, "GEN")
+            ' A refused login takes the pallet box away again.
+            d.Answers.Enqueue("Cancel")
+            d.Click("cmdOpenOK")
+            Assert.False(d.Control(Of Panel)("pnlOpenPack").Visible)
             OpenBoxAsSupervisor(d, "cmdOpenOK")
             Assert.Equal({"PL-0001", "PL-0002"}, d.Control(Of ComboBox)("cboPalletSN").Items.Cast(Of String))
             d.Choose("cboPalletSN", "PL-0001")

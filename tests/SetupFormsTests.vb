@@ -119,7 +119,13 @@ Public Class SetupFormsTests
     <Fact>
     Public Sub OpenRMAPicked_IsStoredAndHeldWhileItsQuantityIsNotReached()
         Using d As New StationDriver(Data, "RMA")
-            Assert.Equal({"RMA-1", "RMA-2"}, d.Control(Of ComboBox)("cboRMANumber").Items.Cast(Of String))
+            ' The host shows the form again; typing still completes the number once.
+            d.Form.ShowSubForm()
+            Dim cbo = d.Control(Of ComboBox)("cboRMANumber")
+            Assert.Equal({"RMA-1", "RMA-2"}, cbo.Items.Cast(Of String))
+            cbo.Text = "RMA-"
+            GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cbo, {New KeyEventArgs(Keys.OemMinus)})
+            Assert.Equal("1", cbo.SelectedText)
             d.Enter("cboRMANumber", "RMA-1")
             Assert.Equal("RMA-1", UtilityMgr.GetCustomData("RMA_NUMBER"))
             Assert.IsType(Of frmMachine)(d.Form)
@@ -210,6 +216,11 @@ Public Class SetupFormsTests
     <Fact>
     Public Sub LotTypeTrue_TakesTheLastOpenLotByItself()
         Using d As New StationDriver(Data, "LOTAUTO")
+            Assert.Equal("LOT-3", d.Form.AuditLot.Description)
+            Assert.IsType(Of frmMachine)(d.Form)
+        End Using
+        ' The only open lot is taken the same way.
+        Using d As New StationDriver(Data.Replace("'AUDITING'", "'CLOSED'"), "LOTAUTO")
             Assert.Equal("LOT-3", d.Form.AuditLot.Description)
             Assert.IsType(Of frmMachine)(d.Form)
         End Using
