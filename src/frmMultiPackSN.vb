@@ -582,9 +582,9 @@ Public Class frmMultiPackSN
                     'get the package collection
                     cboPalletSN.Items.Clear()
                     ' GetTaskSetting returns "0" when no second task uses this form, and a
-                    ' configured 0 gives the same result; both fall back to level 2. A non-numeric
-                    ' value makes CInt throw, which the catch below reports.
-                    cutstationNo = CInt(GetTaskSetting(2, M_MULTIPACKNAME, "PACKAGELEVEL"))
+                    ' configured 0, a blank or a non-numeric value give the same result; all fall
+                    ' back to level 2.
+                    cutstationNo = Val(GetTaskSetting(2, M_MULTIPACKNAME, "PACKAGELEVEL"))
                     m_PackageLevel = IIf(cutstationNo = 0, 2, cutstationNo)
                     SetLanguage(True)
 

@@ -122,9 +122,9 @@ Public Class frmPackageSN
             ' COMMANDPROMPT "TRUE" hides and disables the Open Box button when the form loads.
             m_CommandPrompt = UCase(FlexFlow.ConfigurationMgr.GetStationConfigSetting("COMMANDPROMPT"))
 
-            ' The setting text is converted to Boolean here, and the open-status flag is its
-            ' inverse.
-            m_CheckPKGStatus = task.GetSetting("CHECKPKGSTATUS")
+            ' The setting text is converted to Boolean here (an empty one leaves it False), and
+            ' the open-status flag is its inverse.
+            If task.GetSetting("CHECKPKGSTATUS") <> "" Then m_CheckPKGStatus = task.GetSetting("CHECKPKGSTATUS")
             ' The OPEN-status test in the Enter handler applies only when the package status check
             ' is off. With CHECKPKGSTATUS on, the CHECKPKGLIST statuses in CheckStatus take its
             ' place.

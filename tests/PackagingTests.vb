@@ -84,20 +84,20 @@ Public Class PackagingTests
   <station name='NOLEVEL' line='1' employee='operator'>
     <config name='CHECKLINE' value='True'/>
     <task form='Input.frmPackageSN'>
-      <setting name='CHECKPKGSTATUS' value='FALSE'/>
       <collection name='PACKAGESNPATTERN'><value>BX-####</value></collection>
     </task>
     <task form='Input.frmMachine'/>
   </station>
   <station name='MULTINOLEVEL' line='1' employee='operator'>
+    <config name='CHECKLINE' value='True'/>
     <task form='Input.frmMultiPackSN'>
       <collection name='PACKAGESNPATTERN'><value>BX-####</value></collection>
     </task>
+    <task form='Input.frmMultiPackSN'/>
     <task form='Input.frmMachine'/>
   </station>
   <station name='GENNOLEVEL' line='1' employee='operator'>
     <task form='Input.frmMultiPackGenSN'>
-      <setting name='AUTOGENERATESN' value='TRUE'/>
       <setting name='SNFORMAT' value='BOX'/>
     </task>
     <task form='Input.frmMachine'/>
@@ -186,7 +186,7 @@ Public Class PackagingTests
             Assert.Equal("BX-0001", Held("1"))
             Assert.Equal("TRUE", UtilityMgr.GetCustomData("PackedDetail"))
         End Using
-        ' With no level set the task packs boxes, and its status checks still apply.
+        ' With no level or status-check setting the task packs boxes, and a closed one is refused.
         Using d As New StationDriver(Data, "NOLEVEL")
             d.Enter("cboPackageSN", "BX-0002")
             Assert.Equal(1000045, d.LastError)
@@ -317,6 +317,11 @@ Public Class PackagingTests
             Assert.Equal(1, PackageMgr.GetPackage("BX-3001").Stage)
             Assert.Equal("BX-3001", Held("1"))
         End Using
+        ' Open Box with no level set on the second task lists the pallets.
+        Using d As New StationDriver(Data, "MULTINOLEVEL")
+            OpenBoxAsSupervisor(d, "cmdOpenBox")
+            Assert.Equal({"PL-0001", "PL-0002"}, d.Control(Of ComboBox)("cboPalletSN").Items.Cast(Of String))
+        End Using
     End Sub
 
     <Fact>
@@ -376,8 +381,9 @@ Public Class PackagingTests
             Assert.Equal("BX-5001", UtilityMgr.GetCustomData("PACKLEVEL1"))
             Assert.NotNull(UtilityMgr.GetCustomData("AUTOGENERATESN"))
         End Using
-        ' With no level set the auto task generates a box.
+        ' With no level or auto-generate setting, New Serial Number generates a box.
         Using d As New StationDriver(Data, "GENNOLEVEL")
+            d.Click("cmdGenSN")
             Assert.IsType(Of frmMachine)(d.Form)
             Assert.Equal(1, PackageMgr.GetPackage("BX-5001").Stage)
             Assert.Equal("BX-5001", Held("1"))
