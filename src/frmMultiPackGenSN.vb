@@ -73,10 +73,8 @@ Public Class frmMultiPackGenSN
             Me.m_ReuseSN = UCase(Me.Task.GetSetting("REUSESN"))
             Me.m_ReUseSNByStation = UCase(Me.Task.GetSetting("REUSESNBYSTATION"))
             Me.m_SNFormat = Me.Task.GetSetting("SNFORMAT")
-            If IsNumeric(Me.Task.GetSetting("PACKAGELEVEL")) Then Me.m_PackageLevel = UCase(Me.Task.GetSetting("PACKAGELEVEL"))
+            If IsNumeric(Me.Task.GetSetting("PACKAGELEVEL")) Then Me.m_PackageLevel = UCase(Me.Task.GetSetting("PACKAGELEVEL")) Else Me.m_PackageLevel = 1
             If Me.Task.GetSetting("AUTOGENERATESN") <> "" Then Me.m_AutoGenerateSN = Me.Task.GetSetting("AUTOGENERATESN")
-
-            If Not IsNumeric(Me.Task.GetSetting("PACKAGELEVEL")) Then Me.m_PackageLevel = 1
             ' Empty reuse settings become "FALSE", so the later checks against "TRUE" read them as
             ' off.
             If m_ReuseSN = "" Then m_ReuseSN = "FALSE"

@@ -517,9 +517,9 @@ Public Class frmMultiPackSN
                                 End If
 
                             Else
-                                If IsNumeric(Task.GetSetting("PACKAGELEVEL")) Then m_PackageLevel = Task.GetSetting("PACKAGELEVEL")
-
-                                If Not (IsNumeric(Task.GetSetting("PACKAGELEVEL"))) Then
+                                If IsNumeric(Task.GetSetting("PACKAGELEVEL")) Then
+                                    m_PackageLevel = Task.GetSetting("PACKAGELEVEL")
+                                Else
                                     m_PackageLevel = 1
                                 End If
 
