@@ -141,10 +141,6 @@ Public Class PackagingTests
         Return CType(form.Controls.Find("lstInfo", True)(0), ListBox).Items.Cast(Of String).ToArray()
     End Function
 
-    Private Shared Sub KeyUp(ByVal ctl As Control, ByVal key As Keys)
-        GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, {New KeyEventArgs(key)})
-    End Sub
-
     Private Shared Sub OpenBoxAsSupervisor(ByVal d As StationDriver, ByVal button As String)
         d.Answers.Enqueue("supervisor/sup")
         d.Click(button)
@@ -241,7 +237,7 @@ Public Class PackagingTests
             Dim cbo = d.Control(Of ComboBox)("cboPackageSN")
             Assert.Equal({"BX-0001", "BX-0102"}, cbo.Items.Cast(Of String))
             cbo.Text = "BX-01"
-            KeyUp(cbo, Keys.D1)
+            d.KeyUp(cbo, Keys.D1)
             Assert.Equal("02", cbo.SelectedText)
             d.Choose("cboPackageSN", "BX-0001")
             Assert.Equal({"U1", "U2"}, d.Control(Of ListBox)("lsbPackedUnit").Items.Cast(Of String))

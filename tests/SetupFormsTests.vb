@@ -124,7 +124,7 @@ Public Class SetupFormsTests
             Dim cbo = d.Control(Of ComboBox)("cboRMANumber")
             Assert.Equal({"RMA-1", "RMA-2"}, cbo.Items.Cast(Of String))
             cbo.Text = "RMA-"
-            GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cbo, {New KeyEventArgs(Keys.OemMinus)})
+            d.KeyUp(cbo, Keys.OemMinus)
             Assert.Equal("1", cbo.SelectedText)
             d.Enter("cboRMANumber", "RMA-1")
             Assert.Equal("RMA-1", UtilityMgr.GetCustomData("RMA_NUMBER"))

@@ -61,6 +61,11 @@ Public Class StationDriver
         GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {New KeyPressEventArgs(c)})
     End Sub
 
+    ''' <summary>Releases the key in the control, as after typing it (autocomplete runs on KeyUp).</summary>
+    Public Sub KeyUp(ByVal ctl As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {New KeyEventArgs(key)})
+    End Sub
+
     Public Sub Click(ByVal name As String)
         Control(Of Button)(name).PerformClick()
         Pump()
