@@ -342,7 +342,7 @@ Public Class POFormsTests
     Private Shared Sub Type(ByVal d As StationDriver, ByVal f As Form, ByVal name As String, ByVal text As String)
         Dim ctl = Find(Of Control)(f, name)
         ctl.Text = text
-        d.Key(ctl, ChrW(13))
+        d.Key(ctl, ControlChars.Cr)
     End Sub
 
     Private Shared Sub DoubleClick(ByVal c As Control)

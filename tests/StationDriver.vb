@@ -53,7 +53,7 @@ Public Class StationDriver
     Public Sub Enter(ByVal name As String, ByVal text As String)
         Dim ctl = Control(Of Control)(name)
         ctl.Text = text
-        Key(ctl, ChrW(13))
+        Key(ctl, ControlChars.Cr)
         Pump()
     End Sub
 
