@@ -12,7 +12,7 @@ Public Class frmMachine
 
 #End Region
 
-#Region " Declarbations "
+#Region " Declarations "
 
     Private m_ErrorForm As FlexFlow.ffInterfaces.IFFErrorMessageForm = ErrorMessage_Form.ErrorMessageFormLoader.GetErrorMessageForm
 
@@ -35,7 +35,7 @@ Public Class frmMachine
 
 #Region " Private Event Procedures "
     Private Sub cboMachineID_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboMachineID.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             ' Passes Nothing for sender and e, so the OK handler must not read them.
             Call cmdOK_Click(Nothing, Nothing)
         End If
@@ -43,7 +43,7 @@ Public Class frmMachine
 
 #End Region
 
-#Region " Pubic Procedures "
+#Region " Public Procedures "
     Public Overrides Sub ShowSubForm()
         Dim col As FlexFlow.MachineCollection
         Dim currentMachine As FlexFlow.Machine
@@ -56,9 +56,9 @@ Public Class frmMachine
         ' The reset flag is stored before the early exit, so it is refreshed even when a machine
         ' is already set. The match ignores case, and any value other than TRUE stores FALSE.
         If Task.GetSetting("ALLOWRESETMACHINE").ToUpper = "TRUE" Then
-            FlexFlow.UtilityMgr.AddCustomData("ALLOWRESETMACHINE", CType("TRUE", Object))
+            FlexFlow.UtilityMgr.AddCustomData("ALLOWRESETMACHINE", "TRUE")
         Else
-            FlexFlow.UtilityMgr.AddCustomData("ALLOWRESETMACHINE", CType("FALSE", Object))
+            FlexFlow.UtilityMgr.AddCustomData("ALLOWRESETMACHINE", "FALSE")
         End If
 
         ' With a machine already chosen, the form closes without loading the machine list.
