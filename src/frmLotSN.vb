@@ -151,28 +151,27 @@ Partial Public Class frmLotSN
     ''' The current employee is tried first, then a login prompt. Login results other than 1 or 2,
     ''' and exceptions, return False without a message.
     ''' </summary>
-    Private Function CheckAccess(Optional ByVal Type As String = "OpenBox") As Boolean
+    Private Function CheckAccess(Optional ByVal Operation As String = "OpenBox") As Boolean
         Try
-            Dim bResult As Boolean
-            Dim bMode As Boolean
+            Dim bHasAccess As Boolean
             Dim oLogin As FFLogin
 
             CheckAccess = False
             oLogin = New FFLogin
 
-            bMode = EmployeeMgr.CurrentEmployee().HasAccess("Station", "Package", Type)
-            If bMode = True Then
+            bHasAccess = EmployeeMgr.CurrentEmployee().HasAccess("Station", "Package", Operation)
+            If bHasAccess = True Then
                 CheckAccess = True
                 Exit Function
             End If
 
             oLogin.ShowLogin()
             If oLogin.Result = 1 Then
-                bMode = oLogin.LoginEmployee().HasAccess("Station", "Package", Type)
-                If bMode = True Then
+                bHasAccess = oLogin.LoginEmployee().HasAccess("Station", "Package", Operation)
+                If bHasAccess = True Then
                     CheckAccess = True
                     Exit Function
-                ElseIf bMode = False Then
+                ElseIf bHasAccess = False Then
                     m_oErrForm.RaiseError(1000007, "", "")
                     CheckAccess = False
                     Exit Function
@@ -198,14 +197,14 @@ Partial Public Class frmLotSN
             CheckPattern = False
             Dim settings As SettingsCollection = task.GetSettingCollection("LOTSNPATTERN")
             Dim setting As SettingsCollection.Setting
-            Dim sLotSNPattern As String
+            Dim sUpperLotSN As String
 
 
             For Each setting In settings
                 ' Both the entry and the pattern are uppercased, so Like matching ignores case.
                 ' With no patterns configured, the result is False and every entry is rejected.
-                sLotSNPattern = m_LotSN.ToUpper()
-                If sLotSNPattern Like setting.Value.ToUpper() Then
+                sUpperLotSN = m_LotSN.ToUpper()
+                If sUpperLotSN Like setting.Value.ToUpper() Then
                     CheckPattern = True
                     Exit Function
                 End If
@@ -224,7 +223,7 @@ Partial Public Class frmLotSN
 
 #Region "Control Command Action"
 
-    Private Sub frmPackageSN_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub frmLotSN_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
         ' Focus goes to the serial box only when no control is active.
         If Me.ActiveControl Is Nothing Then
             cboLotSN.Focus()
@@ -279,7 +278,7 @@ Partial Public Class frmLotSN
 
                     UtilityMgr.AddCustomData("OBA_LOTSN", oWIPAuditLot)
 
-                    MyBase.AuditLot = CType(oWIPAuditLot, AuditLot)
+                    MyBase.AuditLot = oWIPAuditLot
                     MyBase.CloseSubForm()
                     oWIPAuditLot = Nothing
                     Exit Sub
@@ -353,7 +352,7 @@ Partial Public Class frmLotSN
                             End If
                             UtilityMgr.AddCustomData("OBA_LOTSN", oAuditLot)
 
-                            MyBase.AuditLot = CType(oAuditLot, FlexFlow.AuditLot)
+                            MyBase.AuditLot = oAuditLot
                             MyBase.CloseSubForm()
                         Else
                             ' An unknown lot still closes the form. The typed string, not an
