@@ -92,7 +92,7 @@ Partial Public Class frmRMA
 			SetControlText()
 			MyBase.ShowSubForm()
 			' This is called directly because it is not wired to the Load event.
-			frmPO_Load(Nothing, Nothing)
+			frmRMA_Load(Nothing, Nothing)
 		Catch fe As FFSystem.FFException
 			m_ErrorForm.RaiseError(fe, "frmRMA::ShowSubForm", "frmRMA::ShowSubForm")
 		Catch ex As Exception
@@ -101,7 +101,7 @@ Partial Public Class frmRMA
 		ShiftFocus(cboRMANumber)
 	End Sub
 
-	Private Sub frmPO_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub frmRMA_Load(ByVal sender As Object, ByVal e As System.EventArgs)
 		Try
 			cmdReset.Visible = True
 			cboRMANumber.Focus()
