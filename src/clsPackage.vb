@@ -123,7 +123,7 @@ Public Class clsPackage
                 If child Is Nothing Then
                     ' With no child packages the panel is neither shown nor refreshed.
                     If pkgCol.Count() = 0 Then Exit Sub
-                    child = DirectCast(pkgCol(pkgCol.Count()), Package)
+                    child = pkgCol(pkgCol.Count())
                 End If
                 UtilityMgr.AddCustomData(CStr(child.Stage), child)
                 ' SNTYPE defaults to ANY only when unset, so an existing value is kept.
