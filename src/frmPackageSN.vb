@@ -344,7 +344,7 @@ Public Class frmPackageSN
     ''' </remarks>
     Private Function CheckPattern() As Boolean
         Try
-            Dim i As Boolean = False
+            Dim bolMatch As Boolean = False
             Dim oSettingCollection As SettingsCollection = task.GetSettingCollection("PACKAGESNPATTERN")
             Dim oItem As SettingsCollection.Setting
 
@@ -353,12 +353,12 @@ Public Class frmPackageSN
                 ' "PK####" accepts "pk1234" but not "pk12345". An empty PACKAGESNPATTERN
                 ' collection rejects every serial number, and an exception also ends with False.
                 If m_PackageSN.ToUpper Like oItem.Value.ToUpper Then
-                    i = True
+                    bolMatch = True
                     Exit For
                 End If
             Next
 
-            Return i
+            Return bolMatch
         Catch SysExcept As FFSystem.FFException
             m_oErrForm.RaiseError(SysExcept, "frmPackageSN::CheckPattern", "frmPackageSN::CheckPattern")
         Catch ex As Exception
@@ -493,11 +493,11 @@ Public Class frmPackageSN
                 Return oChildUnit
             End If
         Catch SysExcept As FFSystem.FFException
-            m_oErrForm.RaiseError(SysExcept, CStr(m_Package.SerialNumber), "frmPackageSN::GetPackedUnit")
+            m_oErrForm.RaiseError(SysExcept, m_Package.SerialNumber, "frmPackageSN::GetPackedUnit")
             cboPackageSN.Text = ""
             cboPackageSN.Focus()
         Catch ex As Exception
-            m_oErrForm.RaiseError(ex, CStr(m_Package.SerialNumber), "frmPackageSN::GetPackedUnit")
+            m_oErrForm.RaiseError(ex, m_Package.SerialNumber, "frmPackageSN::GetPackedUnit")
             cboPackageSN.Text = ""
             cboPackageSN.Focus()
         End Try
@@ -516,7 +516,7 @@ Public Class frmPackageSN
             If oUnit Is Nothing Then
                 ' With no unit, the function ends with its default False. A failed RoutingOK also
                 ' returns False, without a message from this form.
-                m_oErrForm.RaiseError(1103142, CStr(m_Package.SerialNumber), "frmPackageSN::CheckRouting")
+                m_oErrForm.RaiseError(1103142, m_Package.SerialNumber, "frmPackageSN::CheckRouting")
                 cboPackageSN.Text = ""
                 cboPackageSN.Focus()
                 Exit Function
@@ -529,11 +529,11 @@ Public Class frmPackageSN
                 End If
             End If
         Catch SysExcept As FFSystem.FFException
-            m_oErrForm.RaiseError(SysExcept, CStr(m_Package.SerialNumber), "frmPackageSN::CheckRouting")
+            m_oErrForm.RaiseError(SysExcept, m_Package.SerialNumber, "frmPackageSN::CheckRouting")
             cboPackageSN.Text = ""
             cboPackageSN.Focus()
         Catch ex As Exception
-            m_oErrForm.RaiseError(ex, CStr(m_Package.SerialNumber), "frmPackageSN::CheckRouting")
+            m_oErrForm.RaiseError(ex, m_Package.SerialNumber, "frmPackageSN::CheckRouting")
             cboPackageSN.Text = ""
             cboPackageSN.Focus()
         End Try
@@ -788,8 +788,8 @@ Public Class frmPackageSN
 
     Private Sub cboPackageSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPackageSN.KeyPress
         Try
-            ' 13 is the Enter key. Other keys are left to the combo box.
-            If KeyAscii(e) = 13 Then
+            ' Other keys are left to the combo box.
+            If KeyAscii(e) = Keys.Enter Then
                 If cboPackageSN.Text <> "" Then
                     m_PackageSN = Trim(UCase(cboPackageSN.Text))
 
