@@ -63,7 +63,7 @@ Public Class frmPGenSN
     ''' This has no Handles clause. ShowSubForm calls it after the settings are loaded, so a queued
     ''' count in SNQTY is acted on before the count box is shown.
     ''' </summary>
-    Private Sub frmGenSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmPGenSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             Dim strTotalGenSN As String
             strTotalGenSN = UtilityMgr.GetCustomData("SNQTY")
@@ -135,21 +135,21 @@ Public Class frmPGenSN
     Private Function GetGlobalSetting() As Boolean
         Try
             Dim iCount As Integer
-            Dim temp As FlexFlow.SettingsCollection.Setting
-            Dim objPartt As FlexFlow.Part
+            Dim objSetting As FlexFlow.SettingsCollection.Setting
+            Dim objSettingsPart As FlexFlow.Part
             Dim strStartToPOFlag As String
             Dim objPart As FlexFlow.Part
 
             GetGlobalSetting = True
             If Not Me.Part Is Nothing Then
-                objPartt = Me.Part
+                objSettingsPart = Me.Part
             ElseIf Not Me.ProductionOrder Is Nothing Then
-                objPartt = Me.ProductionOrder.Part
+                objSettingsPart = Me.ProductionOrder.Part
             End If
             ' Settings are refreshed for the part before they are read, so part-level values are
             ' the ones used. The form's part is taken before the order's part.
-            If Not objPartt Is Nothing Then
-                Me.Task.RefreshSettings(objPartt)
+            If Not objSettingsPart Is Nothing Then
+                Me.Task.RefreshSettings(objSettingsPart)
             End If
 
             m_bStartToPO = UCase(Me.Task.GetSetting("bStartToPO"))
@@ -193,51 +193,51 @@ Public Class frmPGenSN
             ' GenNOofBOARD. Hashtable.Add throws on an existing key, so the tables must already
             ' have been emptied by DisposeObject.
             iCount = 0
-            For Each temp In m_PanelNoOfBoard
-                m_PanelNoOfBoardHT.Add(iCount, temp.Value)
+            For Each objSetting In m_PanelNoOfBoard
+                m_PanelNoOfBoardHT.Add(iCount, objSetting.Value)
                 iCount += 1
             Next
 
             iCount = 0
-            For Each temp In m_PanelPart
-                m_PanelPartHT.Add(iCount, temp.Value)
+            For Each objSetting In m_PanelPart
+                m_PanelPartHT.Add(iCount, objSetting.Value)
                 iCount += 1
             Next
 
             iCount = 0
-            For Each temp In m_PanelPartRevision
+            For Each objSetting In m_PanelPartRevision
                 ' A revision of "*" is passed to the part lookup as an empty revision.
-                m_PanelPartRevisionHT.Add(iCount, IIf(temp.Value = "*", "", temp.Value))
+                m_PanelPartRevisionHT.Add(iCount, IIf(objSetting.Value = "*", "", objSetting.Value))
                 iCount += 1
             Next
 
             iCount = 0
-            For Each temp In m_PanelSNFormat
-                m_PanelSNFormatHT.Add(iCount, temp.Value)
+            For Each objSetting In m_PanelSNFormat
+                m_PanelSNFormatHT.Add(iCount, objSetting.Value)
                 iCount += 1
             Next
 
             iCount = 0
-            For Each temp In m_PanelSNMask
-                m_PanelSNMaskHT.Add(iCount, temp.Value)
+            For Each objSetting In m_PanelSNMask
+                m_PanelSNMaskHT.Add(iCount, objSetting.Value)
                 iCount += 1
             Next
 
             iCount = 0
-            For Each temp In m_PanelBoardFormat
-                m_PanelBoardFormatHT.Add(iCount, temp.Value)
+            For Each objSetting In m_PanelBoardFormat
+                m_PanelBoardFormatHT.Add(iCount, objSetting.Value)
                 iCount += 1
             Next
 
             iCount = 0
-            For Each temp In m_PanelUnitDetail
-                m_PanelUnitDetailHT.Add(iCount, temp.Value)
+            For Each objSetting In m_PanelUnitDetail
+                m_PanelUnitDetailHT.Add(iCount, objSetting.Value)
                 iCount += 1
             Next
 
             iCount = 0
-            For Each temp In m_PanelUnitDetailField
-                m_PanelUnitDetailFieldHT.Add(iCount, temp.Value)
+            For Each objSetting In m_PanelUnitDetailField
+                m_PanelUnitDetailFieldHT.Add(iCount, objSetting.Value)
                 iCount += 1
             Next
 
@@ -296,9 +296,7 @@ Public Class frmPGenSN
     End Function
 
     Public Function KeyAscii(ByVal UserKeyArgument As System.Windows.Forms.KeyPressEventArgs) As Short
-        Dim ReturnKeyAscii As Short
-        ReturnKeyAscii = Microsoft.VisualBasic.Asc(UserKeyArgument.KeyChar)
-        KeyAscii = ReturnKeyAscii
+        KeyAscii = Microsoft.VisualBasic.Asc(UserKeyArgument.KeyChar)
     End Function
 
     ''' <summary>
@@ -344,7 +342,7 @@ Public Class frmPGenSN
                     pnlNoOfSN.Visible = True
                     lblHeader.Visible = False
                     MyBase.ShowSubForm()
-                    Call frmGenSN_Load(Nothing, Nothing)
+                    Call frmPGenSN_Load(Nothing, Nothing)
                     txtNoSN.Focus()
                 End If
 
@@ -368,7 +366,6 @@ Public Class frmPGenSN
     Private Function CreateUnit(ByVal NoOfSN As Integer) As Boolean
         Try
             Dim objUnitCollection As FlexFlow.UnitCollection
-            Dim htSettingValue As New Hashtable()
             Dim strDoQuantity As String
             CreateUnit = False
             ' A production order or a part is required to create units.
@@ -388,7 +385,7 @@ Public Class frmPGenSN
 
                 m_objUnit = UnitMgr.GetUnit(m_UnitSN)
                 If m_objUnit Is Nothing Then
-                    m_objUnit = UnitMgr.CreateUnit(m_UnitSN, "SerialNumber", CType(Me.Part, FlexFlow.Part), CType(Me.ProductionOrder, FlexFlow.ProductionOrder))
+                    m_objUnit = UnitMgr.CreateUnit(m_UnitSN, "SerialNumber", Me.Part, Me.ProductionOrder)
                 Else
                     'add warning box to remind user when key in number, 
                     '                     show current number and skip this number and continue generate next sn or stop the process
@@ -420,7 +417,7 @@ Public Class frmPGenSN
                     End If
 
                 End If
-                Me.Unit = CType(m_objUnit, FlexFlow.Unit)
+                Me.Unit = m_objUnit
                 m_PanelBuilder.Panel = m_objUnit
             End If
 
@@ -432,7 +429,7 @@ Public Class frmPGenSN
             If GenerateBoard() = False Then
 
                 ' The arguments are the REUSESN flag, the start-to-order flag, and False.
-                objUnitCollection = UnitMgr.FillPanel(m_PanelBuilder, IIf(m_ReuseSN.ToString.ToUpper = "TRUE", True, False), IIf(m_StartToPO.ToString.ToUpper = "TRUE", True, False), False)
+                objUnitCollection = UnitMgr.FillPanel(m_PanelBuilder, IIf(m_ReuseSN.ToUpper = "TRUE", True, False), IIf(m_StartToPO.ToString.ToUpper = "TRUE", True, False), False)
                 ' Nothing was created. SNQTY is left unchanged, so the count is not used up, and a
                 ' fresh builder keeps this attempt's panel parts out of the next one.
                 If objUnitCollection.Count <= 0 Then
@@ -448,7 +445,7 @@ Public Class frmPGenSN
                 ' With no panel number generated here, the panel is looked up from the first
                 ' created unit. The collection is indexed from 1.
                 If m_CreatePanel <> "TRUE" Then
-                    Me.Unit = CType(UnitMgr.GetPanel(CType(objUnitCollection(1), FlexFlow.Unit).SerialNumber), FlexFlow.Unit)
+                    Me.Unit = UnitMgr.GetPanel(objUnitCollection(1).SerialNumber)
                 End If
 
                 Me.GeneratedSerialNumber = " "
@@ -510,11 +507,11 @@ Public Class frmPGenSN
     ''' </summary>
     Private Function GetNewSN() As String
         Try
-            Dim objXmlDetailBuiler As FlexFlow.XMLDetailBuilder
+            Dim objXmlDetailBuilder As FlexFlow.XMLDetailBuilder
             Dim objSerialnumber As FlexFlow.SerialNumber
             Dim objPart As FlexFlow.Part
             Dim objProductionOrder As FlexFlow.ProductionOrder
-            Dim objSettings As FlexFlow.SettingsCollection.Setting
+            Dim objNameSetting As FlexFlow.SettingsCollection.Setting
             Dim objSNBldrSettingNameCollection As FlexFlow.SettingsCollection
             Dim objSNBldrSettingValueCollection As FlexFlow.SettingsCollection
             Dim objSetting As FlexFlow.SettingsCollection.Setting
@@ -524,7 +521,7 @@ Public Class frmPGenSN
             GetNewSN = ""
             Dim intcounter As Integer = 0
 
-            objXmlDetailBuiler = New FlexFlow.XMLDetailBuilder
+            objXmlDetailBuilder = New FlexFlow.XMLDetailBuilder
             objSNBldrSettingNameCollection = New FlexFlow.SettingsCollection
             objSNBldrSettingValueCollection = New FlexFlow.SettingsCollection
 
@@ -535,7 +532,7 @@ Public Class frmPGenSN
             If objProductionOrder Is Nothing And Not (Me.Unit Is Nothing) Then objProductionOrder = Me.Unit.ProductionOrder
             If objProductionOrder Is Nothing And objPart Is Nothing And Not (Me.Unit Is Nothing) Then Me.Part = Me.Unit.Part
 
-            If Not objXmlDetailBuiler Is Nothing Then
+            If Not objXmlDetailBuilder Is Nothing Then
                 objSNBldrSettingNameCollection = Me.Task.GetSettingCollection("CUSTOMSNSETTINGNAME")
                 objSNBldrSettingValueCollection = Me.Task.GetSettingCollection("CUSTOMSNSETTINGVALUE")
 
@@ -545,8 +542,8 @@ Public Class frmPGenSN
                     GetNewSN = ""
                     Exit Function
                 Else
-                    For Each objSettings In objSNBldrSettingNameCollection
-                        htSettingName.Add(intcounter, objSettings.Value)
+                    For Each objNameSetting In objSNBldrSettingNameCollection
+                        htSettingName.Add(intcounter, objNameSetting.Value)
                         intcounter += 1
                     Next
                     intcounter = 0
@@ -560,8 +557,8 @@ Public Class frmPGenSN
                             End If
                         ElseIf objSetting.Value.ToUpper = "PACKAGEID" Then
                             ' Packages is indexed from 1.
-                            If Not CType(Me.Packages.Item(1), FlexFlow.Package) Is Nothing Then
-                                htSettingValue.Add(intcounter, CType(Me.Packages.Item(1), FlexFlow.Package).ID)
+                            If Not Me.Packages.Item(1) Is Nothing Then
+                                htSettingValue.Add(intcounter, Me.Packages.Item(1).ID)
                             End If
                         Else
                             htSettingValue.Add(intcounter, objSetting.Value)
@@ -571,18 +568,18 @@ Public Class frmPGenSN
 
                     ' A position with no stored value passes Nothing as its value.
                     For intcounter = 0 To htSettingName.Count - 1
-                        objXmlDetailBuiler.Add(htSettingName(intcounter), htSettingValue(intcounter))
+                        objXmlDetailBuilder.Add(htSettingName(intcounter), htSettingValue(intcounter))
                     Next
                 End If
             End If
 
             ' The order is preferred over the part when both are present.
             If Not objProductionOrder Is Nothing Then
-                objSerialnumber = FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), Nothing, objProductionOrder, objXmlDetailBuiler)
+                objSerialnumber = FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), Nothing, objProductionOrder, objXmlDetailBuilder)
             ElseIf Not objPart Is Nothing Then
-                objSerialnumber = FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), objPart, Nothing, objXmlDetailBuiler)
+                objSerialnumber = FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), objPart, Nothing, objXmlDetailBuilder)
             Else
-                objSerialnumber = FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), Nothing, Nothing, objXmlDetailBuiler)
+                objSerialnumber = FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), Nothing, Nothing, objXmlDetailBuilder)
             End If
 
             GetNewSN = objSerialnumber.SerialNumber
@@ -611,7 +608,7 @@ Public Class frmPGenSN
        ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtNoSN.KeyPress
         Dim strFormat As String
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
                 If txtNoSN.Text <> "" Then
                     strFormat = "Min: " + m_MinGenSN + " - Max: " + m_MaxGenSN
                     ' IsNumeric accepts decimals, and CInt rounds to even, so "2.5" becomes 2. A
