@@ -125,7 +125,7 @@ Namespace Input
                     ' status drops the order and leads to a fresh choice.
                     If Me.ProductionOrder.Status.Description.ToUpper = "ACTIVE" _
                             Or Me.ProductionOrder.Status.Description.ToUpper = "RELEASED" Then
-                        Dim poCount As ProductionOrderCounter = ProductionOrderMgr.GetProductionOrderCounters(CType(Me.ProductionOrder, FlexFlow.ProductionOrder), Nothing)
+                        Dim poCount As ProductionOrderCounter = ProductionOrderMgr.GetProductionOrderCounters(Me.ProductionOrder, Nothing)
                         ' The order stays selected only while the current line still has room:
                         ' StartedQuantity must be below LineQuantity plus AllowOverBuild. With
                         ' LineQuantity 100 and AllowOverBuild 5, 104 started closes the screen
@@ -247,7 +247,7 @@ Namespace Input
                     m_ErrorForm.RaiseError(1000030, "", "")
                     Return False
                 End If
-                Me.ProductionOrder = CType(prodOrder, FlexFlow.ProductionOrder)
+                Me.ProductionOrder = prodOrder
                 Return True
             Catch ffEx As FFException
                 m_ErrorForm.RaiseError(ffEx, "frmPO::GetHighestPriorityPO", "frmPO::GetHighestPriorityPO")
