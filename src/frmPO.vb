@@ -204,21 +204,21 @@ Namespace Input
         '' load all production orders
         Private Sub LoadProductionOrders()
             Dim prodOrder As ProductionOrder
-            Dim prodOrderDesc As ProductionOrderCollection
+            Dim prodOrders As ProductionOrderCollection
             Try
                 '' clear
                 Me.cboPONumber.Items.Clear()
 
                 '' get the value from database
-                prodOrderDesc = ProductionOrderMgr.GetActiveProductionOrders4Line_ToLoad(Nothing)
+                prodOrders = ProductionOrderMgr.GetActiveProductionOrders4Line_ToLoad(Nothing)
                 ' A Nothing result leaves the combo box empty, because it was already cleared
                 ' above.
-                If prodOrderDesc Is Nothing Then
+                If prodOrders Is Nothing Then
                     Me.m_ErrorForm.RaiseError(1000019, "", "")
                     Exit Sub
                 Else
                     '' add into combo box
-                    For Each prodOrder In prodOrderDesc
+                    For Each prodOrder In prodOrders
                         Me.cboPONumber.Items.Add(prodOrder)
                     Next
                 End If
@@ -336,7 +336,7 @@ Namespace Input
             If Me.cboPONumber.Text <> "" Then
                 Dim pof As ProductionOrder
                 Dim lo As LineOrder
-                Dim loTemp As LineOrder
+                Dim loCurrentLine As LineOrder
                 lineFF = LineMgr.GetCurrentLine
                 ' Details are read again by the typed order number, not taken from the selected
                 ' combo item.
@@ -344,7 +344,7 @@ Namespace Input
 
                 '' pick the one still open on current line if not keep this one
                 lo = pof.GetLineOrder(lineFF)
-                loTemp = lo
+                loCurrentLine = lo
                 ' If the current line's order is full, the order from GetLineOrder(Nothing) is
                 ' shown instead. If that one is full too, the current line's order is shown
                 ' anyway. A full line order with LineQuantity 100, AllowOverBuild 0 and Started
@@ -352,7 +352,7 @@ Namespace Input
                 If lo.StartedQuantity >= (lo.LineQuantity + lo.AllowOverBuild) Then
                     lo = pof.GetLineOrder(Nothing)
                     If lo.StartedQuantity >= (lo.LineQuantity + lo.AllowOverBuild) Then
-                        lo = loTemp
+                        lo = loCurrentLine
                     End If
                 End If
 
