@@ -36,7 +36,7 @@ Public Class frmValidatePN
     End Sub
 #End Region
 
-#Region "PORPERTIES"
+#Region "PROPERTIES"
 
     ''' <summary>
     ''' Only the first non-Nothing value is kept and later assignments are ignored. The value is
