@@ -162,9 +162,9 @@ Public Class frmValidatePN
 
     Private Sub cboPN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPN.KeyPress
         Try
-            ' Enter (13) submits. An empty part number is ignored so that a stray Enter does not
+            ' Enter submits. An empty part number is ignored so that a stray Enter does not
             ' raise an error.
-            If Asc(e.KeyChar) = 13 Then
+            If Asc(e.KeyChar) = Keys.Enter Then
                 If cboPN.Text = "" Then
                     Exit Try
                 End If
@@ -202,7 +202,7 @@ Public Class frmValidatePN
 
     Private Sub cboPNFamily_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPNFamily.KeyPress
         Try
-            If Asc(e.KeyChar) = 13 Then
+            If Asc(e.KeyChar) = Keys.Enter Then
                 If SearchComboBox(cboPNFamily, cboPNFamily.Text) Then
                     GetPartByFamily()
                     ShiftFocus(cboPN)
