@@ -332,15 +332,15 @@ Public Class frmValidatePN
                 ' Builds the comparison key: trimmed, upper-cased part number, plus "_" and
                 ' revision when a revision exists. For example "ab12 " with revision "c" gives
                 ' "AB12_C", and with an empty revision gives "AB12".
-                _UnitPN = m_MyBaseUnit.Part.PartNumber.ToString.Trim.ToUpper + IIf(m_MyBaseUnit.Part.Revision.ToString.Trim.ToUpper = "", "", "_") + m_MyBaseUnit.Part.Revision.ToString.Trim.ToUpper
+                _UnitPN = m_MyBaseUnit.Part.PartNumber.Trim.ToUpper + IIf(m_MyBaseUnit.Part.Revision.Trim.ToUpper = "", "", "_") + m_MyBaseUnit.Part.Revision.Trim.ToUpper
             End If
 
             If Not m_MyBaseImportUnit Is Nothing Then
-                _ImportUnitPN = m_MyBaseImportUnit.PartNumber.ToString.Trim.ToUpper + IIf(m_MyBaseImportUnit.Revision.ToString.Trim.ToUpper = "", "", "_") + m_MyBaseImportUnit.Revision.ToString.Trim.ToUpper
+                _ImportUnitPN = m_MyBaseImportUnit.PartNumber.Trim.ToUpper + IIf(m_MyBaseImportUnit.Revision.Trim.ToUpper = "", "", "_") + m_MyBaseImportUnit.Revision.Trim.ToUpper
             End If
 
             If Not m_MyBasePart Is Nothing Then
-                _PartPN = m_MyBasePart.PartNumber.ToString.Trim.ToUpper + IIf(m_MyBasePart.Revision.ToString.Trim.ToUpper = "", "", "_") + m_MyBasePart.Revision.ToString.Trim.ToUpper
+                _PartPN = m_MyBasePart.PartNumber.Trim.ToUpper + IIf(m_MyBasePart.Revision.Trim.ToUpper = "", "", "_") + m_MyBasePart.Revision.Trim.ToUpper
             End If
 
 
