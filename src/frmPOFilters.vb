@@ -649,11 +649,11 @@ Public Class frmPOFilters
             If TypeOf PortedControl Is GroupBox Then
                 ' The field combo is found by the name built in cmdAddFilter, so a restored box
                 ' must keep its original Name.
-                Dim ControlBox As ComboBox = PortedControl.Controls(PortedControl.Name & "_cboFilterBox")
+                Dim FieldSelect As ComboBox = PortedControl.Controls(PortedControl.Name & "_cboFilterBox")
                 ' The dialog that kept these boxes took its handlers off them when it closed, so
                 ' this dialog's are attached here.
                 AddHandler PortedControl.DoubleClick, AddressOf DeleteGroupBox_DoubleClick
-                AddHandler ControlBox.SelectedIndexChanged, AddressOf cboSelectionChanged
+                AddHandler FieldSelect.SelectedIndexChanged, AddressOf cboSelectionChanged
             End If
             flpFilters.Controls.Add(PortedControl)
             FilterCount += 1 'Increase the name counter
@@ -676,9 +676,9 @@ Public Class frmPOFilters
     Private Sub frmPOFilters_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         For Each PortedControl As Control In FilterList
             If TypeOf PortedControl Is GroupBox Then
-                Dim ControlBox As ComboBox = PortedControl.Controls(PortedControl.Name & "_cboFilterBox")
+                Dim FieldSelect As ComboBox = PortedControl.Controls(PortedControl.Name & "_cboFilterBox")
                 RemoveHandler PortedControl.DoubleClick, AddressOf DeleteGroupBox_DoubleClick
-                RemoveHandler ControlBox.SelectedIndexChanged, AddressOf cboSelectionChanged
+                RemoveHandler FieldSelect.SelectedIndexChanged, AddressOf cboSelectionChanged
             End If
         Next
     End Sub
