@@ -125,7 +125,7 @@ Namespace Input
                     ' status drops the order and leads to a fresh choice.
                     If Me.ProductionOrder.Status.Description.ToUpper = "ACTIVE" _
                             Or Me.ProductionOrder.Status.Description.ToUpper = "RELEASED" Then
-                        Dim poCount As ProductionOrderCounter = ProductionOrderMgr.GetProductionOrderCounters(CType(Me.ProductionOrder, FlexFlow.ProductionOrder), Nothing)
+                        Dim poCount As ProductionOrderCounter = ProductionOrderMgr.GetProductionOrderCounters(Me.ProductionOrder, Nothing)
                         ' The order stays selected only while the current line still has room:
                         ' StartedQuantity must be below LineQuantity plus AllowOverBuild. With
                         ' LineQuantity 100 and AllowOverBuild 5, 104 started closes the screen
@@ -204,21 +204,21 @@ Namespace Input
         '' load all production orders
         Private Sub LoadProductionOrders()
             Dim prodOrder As ProductionOrder
-            Dim prodOrderDesc As ProductionOrderCollection
+            Dim prodOrders As ProductionOrderCollection
             Try
                 '' clear
                 Me.cboPONumber.Items.Clear()
 
                 '' get the value from database
-                prodOrderDesc = ProductionOrderMgr.GetActiveProductionOrders4Line_ToLoad(Nothing)
+                prodOrders = ProductionOrderMgr.GetActiveProductionOrders4Line_ToLoad(Nothing)
                 ' A Nothing result leaves the combo box empty, because it was already cleared
                 ' above.
-                If prodOrderDesc Is Nothing Then
+                If prodOrders Is Nothing Then
                     Me.m_ErrorForm.RaiseError(1000019, "", "")
                     Exit Sub
                 Else
                     '' add into combo box
-                    For Each prodOrder In prodOrderDesc
+                    For Each prodOrder In prodOrders
                         Me.cboPONumber.Items.Add(prodOrder)
                     Next
                 End If
@@ -247,7 +247,7 @@ Namespace Input
                     m_ErrorForm.RaiseError(1000030, "", "")
                     Return False
                 End If
-                Me.ProductionOrder = CType(prodOrder, FlexFlow.ProductionOrder)
+                Me.ProductionOrder = prodOrder
                 Return True
             Catch ffEx As FFException
                 m_ErrorForm.RaiseError(ffEx, "frmPO::GetHighestPriorityPO", "frmPO::GetHighestPriorityPO")
@@ -336,7 +336,7 @@ Namespace Input
             If Me.cboPONumber.Text <> "" Then
                 Dim pof As ProductionOrder
                 Dim lo As LineOrder
-                Dim loTemp As LineOrder
+                Dim loCurrentLine As LineOrder
                 lineFF = LineMgr.GetCurrentLine
                 ' Details are read again by the typed order number, not taken from the selected
                 ' combo item.
@@ -344,7 +344,7 @@ Namespace Input
 
                 '' pick the one still open on current line if not keep this one
                 lo = pof.GetLineOrder(lineFF)
-                loTemp = lo
+                loCurrentLine = lo
                 ' If the current line's order is full, the order from GetLineOrder(Nothing) is
                 ' shown instead. If that one is full too, the current line's order is shown
                 ' anyway. A full line order with LineQuantity 100, AllowOverBuild 0 and Started
@@ -352,7 +352,7 @@ Namespace Input
                 If lo.StartedQuantity >= (lo.LineQuantity + lo.AllowOverBuild) Then
                     lo = pof.GetLineOrder(Nothing)
                     If lo.StartedQuantity >= (lo.LineQuantity + lo.AllowOverBuild) Then
-                        lo = loTemp
+                        lo = loCurrentLine
                     End If
                 End If
 

@@ -36,7 +36,7 @@ Public Class frmValidatePN
     End Sub
 #End Region
 
-#Region "PORPERTIES"
+#Region "PROPERTIES"
 
     ''' <summary>
     ''' Only the first non-Nothing value is kept and later assignments are ignored. The value is
@@ -162,9 +162,9 @@ Public Class frmValidatePN
 
     Private Sub cboPN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPN.KeyPress
         Try
-            ' Enter (13) submits. An empty part number is ignored so that a stray Enter does not
+            ' Enter submits. An empty part number is ignored so that a stray Enter does not
             ' raise an error.
-            If Asc(e.KeyChar) = 13 Then
+            If Asc(e.KeyChar) = Keys.Enter Then
                 If cboPN.Text = "" Then
                     Exit Try
                 End If
@@ -202,7 +202,7 @@ Public Class frmValidatePN
 
     Private Sub cboPNFamily_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPNFamily.KeyPress
         Try
-            If Asc(e.KeyChar) = 13 Then
+            If Asc(e.KeyChar) = Keys.Enter Then
                 If SearchComboBox(cboPNFamily, cboPNFamily.Text) Then
                     GetPartByFamily()
                     ShiftFocus(cboPN)
@@ -332,15 +332,15 @@ Public Class frmValidatePN
                 ' Builds the comparison key: trimmed, upper-cased part number, plus "_" and
                 ' revision when a revision exists. For example "ab12 " with revision "c" gives
                 ' "AB12_C", and with an empty revision gives "AB12".
-                _UnitPN = m_MyBaseUnit.Part.PartNumber.ToString.Trim.ToUpper + IIf(m_MyBaseUnit.Part.Revision.ToString.Trim.ToUpper = "", "", "_") + m_MyBaseUnit.Part.Revision.ToString.Trim.ToUpper
+                _UnitPN = m_MyBaseUnit.Part.PartNumber.Trim.ToUpper + IIf(m_MyBaseUnit.Part.Revision.Trim.ToUpper = "", "", "_") + m_MyBaseUnit.Part.Revision.Trim.ToUpper
             End If
 
             If Not m_MyBaseImportUnit Is Nothing Then
-                _ImportUnitPN = m_MyBaseImportUnit.PartNumber.ToString.Trim.ToUpper + IIf(m_MyBaseImportUnit.Revision.ToString.Trim.ToUpper = "", "", "_") + m_MyBaseImportUnit.Revision.ToString.Trim.ToUpper
+                _ImportUnitPN = m_MyBaseImportUnit.PartNumber.Trim.ToUpper + IIf(m_MyBaseImportUnit.Revision.Trim.ToUpper = "", "", "_") + m_MyBaseImportUnit.Revision.Trim.ToUpper
             End If
 
             If Not m_MyBasePart Is Nothing Then
-                _PartPN = m_MyBasePart.PartNumber.ToString.Trim.ToUpper + IIf(m_MyBasePart.Revision.ToString.Trim.ToUpper = "", "", "_") + m_MyBasePart.Revision.ToString.Trim.ToUpper
+                _PartPN = m_MyBasePart.PartNumber.Trim.ToUpper + IIf(m_MyBasePart.Revision.Trim.ToUpper = "", "", "_") + m_MyBasePart.Revision.Trim.ToUpper
             End If
 
 
