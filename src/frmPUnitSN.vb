@@ -187,7 +187,7 @@ Partial Public Class frmPUnitSN
     End Sub
 
     ''' <summary>
-    ''' Returns the key's character code. Callers compare it with 13, the Enter key.
+    ''' Returns the key's character code. Callers compare it with Keys.Enter.
     ''' </summary>
     Public Function KeyAscii(ByVal UserKeyArgument As KeyPressEventArgs) As Short
         KeyAscii = CShort(Asc(UserKeyArgument.KeyChar))
@@ -977,7 +977,7 @@ Partial Public Class frmPUnitSN
 
     Private Sub txtUnitSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUnitSN.KeyPress
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
 
                 If txtUnitSN.Text <> "" And UCase(txtUnitSN.Text) <> "CLOSE BOX" Then
                     ' First Enter in top/bottom mode. The top panel must pass CheckPanel and must
@@ -2077,7 +2077,6 @@ Partial Public Class frmPUnitSN
 
     Private Sub txtBottomPanel_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBottomPanel.KeyPress
         Try
-            ' Keys.Enter has the value 13, the same Enter test the top handler uses.
             If Asc(e.KeyChar) = Windows.Forms.Keys.Enter Then
                 m_BottomPanelSN = txtBottomPanel.Text
                 If m_BottomPanelSN <> "" Then
