@@ -113,8 +113,8 @@ Partial Public Class frmPUnitSN
     Public Overrides Sub ShowSubForm()
         Try
             Dim ResetBUD As String
-            Dim strTemp1 As String
-            Dim strTemp2 As String
+            Dim AllowResetPN As String
+            Dim AllowResetPO As String
 
             ' All state is cleared before settings are read. GetGlobalSetting adds to the
             ' hashtables by index, and stale entries would make those adds throw.
@@ -129,12 +129,12 @@ Partial Public Class frmPUnitSN
             If m_ScanTopNBottomPanel And IsFillPanel Then
                 btnContinue.Visible = False
                 UtilityMgr.RemoveCustomData("PRINTPANELSERIALNUMBER")
-                Dim prgCount As Integer = CInt(IIf(UtilityMgr.GetCustomData("PrintSequence") Is Nothing, -1, UtilityMgr.GetCustomData("PrintSequence")))
-                If prgCount <> -1 Then
+                Dim printSequence As Integer = CInt(IIf(UtilityMgr.GetCustomData("PrintSequence") Is Nothing, -1, UtilityMgr.GetCustomData("PrintSequence")))
+                If printSequence <> -1 Then
                     Dim objSerialNumberColl As FlexFlow.UnitCollection = CType(UtilityMgr.GetCustomData("SecondPanel"), FlexFlow.UnitCollection)
-                    If prgCount < 2 And Not objSerialNumberColl Is Nothing Then
+                    If printSequence < 2 And Not objSerialNumberColl Is Nothing Then
                         UtilityMgr.AddCustomData("PRINTPANELSERIALNUMBER", objSerialNumberColl)
-                        UtilityMgr.AddCustomData("PrintSequence", prgCount + 1)
+                        UtilityMgr.AddCustomData("PrintSequence", printSequence + 1)
                         btnContinue.Visible = True
                         btnContinue.Text = ConfigurationMgr.GetLabelTextFromCode(6000003)
                         lblUnitSN.Visible = False
@@ -155,9 +155,9 @@ Partial Public Class frmPUnitSN
                 cmdResetBUD.Visible = True
             End If
 
-            strTemp1 = UtilityMgr.GetCustomData("ALLOWRESETPN")
-            strTemp2 = UtilityMgr.GetCustomData("ALLOWRESETPO")
-            If UCase(strTemp1) = "TRUE" Then
+            AllowResetPN = UtilityMgr.GetCustomData("ALLOWRESETPN")
+            AllowResetPO = UtilityMgr.GetCustomData("ALLOWRESETPO")
+            If UCase(AllowResetPN) = "TRUE" Then
                 lblSelectPO.Visible = False
                 lblSelectPN.Visible = True
             End If
@@ -165,7 +165,7 @@ Partial Public Class frmPUnitSN
             Dim MyMachine As FlexFlow.Machine
             MyMachine = CType(MyBase.Machine, FlexFlow.Machine)
 
-            If UCase(strTemp2) = "TRUE" Then
+            If UCase(AllowResetPO) = "TRUE" Then
                 lblSelectPN.Visible = False
                 lblSelectPO.Visible = True
             End If
@@ -257,9 +257,9 @@ Partial Public Class frmPUnitSN
             Dim strFillPanel As String = UCase(MyBase.Task.GetSetting("FILLPANEL"))
             If strFillPanel = "TRUE" Then
                 IsFillPanel = True
-                Dim strTemp As String = ""
-                strTemp = UCase(MyBase.Task.GetSetting("SKIPGENCROSSSN"))
-                If strTemp.Trim = "TRUE" Then
+                Dim strSkipGenCrossSN As String = ""
+                strSkipGenCrossSN = UCase(MyBase.Task.GetSetting("SKIPGENCROSSSN"))
+                If strSkipGenCrossSN.Trim = "TRUE" Then
                     m_SkipGenCrossBoardSN = True
                 End If
             Else
@@ -301,10 +301,10 @@ Partial Public Class frmPUnitSN
                 Return True
             End If
 
-            Dim strScanPanelOrBoardConsumVerification As String = ""
-            strScanPanelOrBoardConsumVerification = UCase(Me.Task.GetSetting("PanelConsumptionVeri"))
+            Dim strPanelConsumptionVeri As String = ""
+            strPanelConsumptionVeri = UCase(Me.Task.GetSetting("PanelConsumptionVeri"))
 
-            If strScanPanelOrBoardConsumVerification.Trim = "TRUE" Then
+            If strPanelConsumptionVeri.Trim = "TRUE" Then
                 m_ScanTopNBottomPanel = True
             End If
 
@@ -498,19 +498,19 @@ Partial Public Class frmPUnitSN
                 ' The scanned-board layouts store revisions and unit details in the same tables
                 ' the generated layout uses, so the board builders read all of them by the same
                 ' index i.
-                For Each BoardPart In m_ScanBoardPartRevision
-                    m_PanelPartRevisionHT.Add(k, IIf(BoardPart.Value = "*", _
-                                              "", BoardPart.Value))
+                For Each Setting In m_ScanBoardPartRevision
+                    m_PanelPartRevisionHT.Add(k, IIf(Setting.Value = "*", _
+                                              "", Setting.Value))
                     k = k + 1
                 Next
                 k = 0
-                For Each NoOfBoard In m_ScanBoardUnitDetail
-                    m_PanelUnitDetailHT.Add(k, NoOfBoard.Value)
+                For Each Setting In m_ScanBoardUnitDetail
+                    m_PanelUnitDetailHT.Add(k, Setting.Value)
                     k = k + 1
                 Next
                 k = 0
-                For Each NoOfBoard In m_ScanBoardUnitDetailField
-                    m_PanelUnitDetailFieldHT.Add(k, NoOfBoard.Value)
+                For Each Setting In m_ScanBoardUnitDetailField
+                    m_PanelUnitDetailFieldHT.Add(k, Setting.Value)
                     k = k + 1
                 Next
                 'put all condition in hastable
@@ -929,17 +929,17 @@ Partial Public Class frmPUnitSN
     Private Sub GetProductStructure(ByVal currPart As Part)
 
         Dim objProductStructure As ProductStructure
-        Dim i As ProductStructure
+        Dim objChild As ProductStructure
         Dim objProductStructureColl As ProductStructureCollection
 
         Try
             objProductStructure = PartMgr.GetProductStructure(currPart)
             objProductStructureColl = objProductStructure.GetChildren
-            For Each i In objProductStructureColl
-                m_PartHT.Add(m_PartCounter, i.PartNumber)
+            For Each objChild In objProductStructureColl
+                m_PartHT.Add(m_PartCounter, objChild.PartNumber)
                 m_PartCounter = m_PartCounter + 1
-                GetProductStructure(i.Part)
-            Next i
+                GetProductStructure(objChild.Part)
+            Next objChild
         Catch objException As FFException
             m_oErrForm.RaiseError(objException, "frmPUnitSN::GetProductStructure", "frmPUnitSN::GetProductStructure")
         Catch exception As Exception
@@ -2136,13 +2136,13 @@ Partial Public Class frmPUnitSN
     ''' boards becomes "8".
     ''' </summary>
     Private Sub DeductCrossBoardQty()
-        Dim intCBToDeduct As Integer = 0
+        Dim intNoOfBoard As Integer = 0
 
         Try
             If m_NumOfCrossBoard > 0 And m_SkipGenCrossBoardSN Then
-                intCBToDeduct = CInt(m_PanelNoOfBoardHT(0).ToString)
-                intCBToDeduct = intCBToDeduct - m_NumOfCrossBoard
-                m_PanelNoOfBoardHT(0) = CStr(intCBToDeduct)
+                intNoOfBoard = CInt(m_PanelNoOfBoardHT(0).ToString)
+                intNoOfBoard = intNoOfBoard - m_NumOfCrossBoard
+                m_PanelNoOfBoardHT(0) = CStr(intNoOfBoard)
             End If
         Catch objException As FFException
             m_oErrForm.RaiseError(objException, "frmPUnitSN::DeductCrossBoardQty", "frmPUnitSN::DeductCrossBoardQty")
