@@ -162,9 +162,6 @@ Partial Public Class frmPUnitSN
                 lblSelectPN.Visible = True
             End If
 
-            Dim MyMachine As FlexFlow.Machine
-            MyMachine = CType(MyBase.Machine, FlexFlow.Machine)
-
             If UCase(AllowResetPO) = "TRUE" Then
                 lblSelectPN.Visible = False
                 lblSelectPO.Visible = True
@@ -881,7 +878,7 @@ Partial Public Class frmPUnitSN
                     objLotControlInfor = CType(UtilityMgr.GetCustomData("LotControlInfor"), Hashtable)
                     If objLotControlInfor Is Nothing Then
                         GetProductStructure(m_objUnit.Part)
-                        objLotControlColl = LotControlMgr.GetLotControlInfo(CType(MyBase.Machine, FlexFlow.Machine))
+                        objLotControlColl = LotControlMgr.GetLotControlInfo(MyBase.Machine)
                         objLotControlInfor = New Hashtable
                         For Each objLotControl In objLotControlColl
                             For j = 0 To m_PartHT.Count - 1
@@ -1835,7 +1832,7 @@ Partial Public Class frmPUnitSN
                 Else
                     ' The scanned board already fills one place, so one fewer is generated. For
                     ' example, 6 per panel gives 5.
-                    m_PanelPartBuilder.Quantity = CInt(NoOfBoard) - 1
+                    m_PanelPartBuilder.Quantity = NoOfBoard - 1
                     If Not PartMgr.GetPart(m_PanelPartHT(i).ToString, m_PanelPartRevisionHT(i).ToString) Is Nothing Then
                         m_PanelPartBuilder.part = PartMgr.GetPart(m_PanelPartHT(i).ToString, m_PanelPartRevisionHT(i).ToString)
                     ElseIf Not MyBase.ProductionOrder Is Nothing Then
