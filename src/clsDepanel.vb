@@ -50,8 +50,8 @@ Public Class clsDepanel
             End If
 
             Return PartMgr.GetPart(ParentPartNumber, ParentPartRevision)
-        Catch Exception As FFException
-            m_ErrorForm.RaiseError(Exception, "", "")
+        Catch objException As FFException
+            m_ErrorForm.RaiseError(objException, "", "")
         Catch ex As System.Exception
             m_ErrorForm.RaiseError(ex, "", "")
         End Try
@@ -61,12 +61,12 @@ Public Class clsDepanel
     ''' <summary>
     ''' Returns True only when the procedure returns 0. ByRef outputs are written only in that case.
     ''' </summary>
-    Public Function PanelConsumptionVerification(ByVal TopPanelSN As String, ByVal BlockCointainedMU As Boolean, ByRef PanelBoardSideInfo As String, ByRef CrossBoardSeq As String, ByRef NumberOfBoardsNeedToCreate As Integer, Optional ByVal BottomPanelSN As String = "") As Boolean
+    Public Function PanelConsumptionVerification(ByVal TopPanelSN As String, ByVal BlockContainedMU As Boolean, ByRef PanelBoardSideInfo As String, ByRef CrossBoardSeq As String, ByRef NumberOfBoardsNeedToCreate As Integer, Optional ByVal BottomPanelSN As String = "") As Boolean
         Dim SPBuilder As New FlexFlow.StoredProcBuilder
         Try
             PanelConsumptionVerification = False
             SPBuilder.AddParameter("@TopPanelSN", TopPanelSN)
-            SPBuilder.AddParameter("@BlockContainedMU", BlockCointainedMU)
+            SPBuilder.AddParameter("@BlockContainedMU", BlockContainedMU)
             ' The bottom panel is sent only when it is non-blank, so single-panel scans omit it.
             If Not BottomPanelSN.Trim = "" Then
                 SPBuilder.AddParameter("@BottomPanelSN", BottomPanelSN)
@@ -86,8 +86,8 @@ Public Class clsDepanel
             NumberOfBoardsNeedToCreate = CType((SPBuilder.GetOutPutParameter("@BoardQty")), Integer)
 
             Return True
-        Catch Exception As FFException
-            m_ErrorForm.RaiseError(Exception, "", "")
+        Catch objException As FFException
+            m_ErrorForm.RaiseError(objException, "", "")
             PanelConsumptionVerification = False
         Catch ex As System.Exception
             m_ErrorForm.RaiseError(ex, "", "")
@@ -96,10 +96,10 @@ Public Class clsDepanel
     End Function
 
     Public Function Depanelize(ByVal TopPanelSN As String, ByVal BottomPanelSN As String, ByVal PanelBuilder As FlexFlow.PanelBuilder, ByVal AssignToPO As Boolean, ByVal EmployeeID As Integer, _
-                            ByVal BlockContainedMU As Boolean, ByVal RetriveAllCreatedBoards As Boolean, ByVal ScanTopNBottomPanelSN As Boolean, _
+                            ByVal BlockContainedMU As Boolean, ByVal RetrieveAllCreatedBoards As Boolean, ByVal ScanTopNBottomPanelSN As Boolean, _
                             ByVal UpdUnitPanelID As Boolean, ByVal PanelBoardInfo As String, ByVal CrossBoardSeq As String, ByRef SPReturnError As Boolean, ByVal MinusPOStartQty As Boolean) As UnitCollection
 
-        Dim SPBuilder As New FlexFlow.StoredProcBuilder, StationXML As String = "", UC As New UnitCollection, oTmpUnitCol As New UnitCollection
+        Dim SPBuilder As New FlexFlow.StoredProcBuilder, StationXML As String = "", UC As New UnitCollection, oSecondPanelUnitCol As New UnitCollection
 
         Try
 
@@ -111,7 +111,7 @@ Public Class clsDepanel
 
             ' Retrieving all created boards sends no panel XML or bottom serial, and forces both
             ' flags to False.
-            If Not RetriveAllCreatedBoards Then
+            If Not RetrieveAllCreatedBoards Then
 
                 SPBuilder.AddParameter("@xmlPanel", PanelBuilder.ToXMLString)
                 SPBuilder.AddParameter("@ScanTopNBottomPanelSN", ScanTopNBottomPanelSN)
@@ -136,7 +136,7 @@ Public Class clsDepanel
             SPBuilder.AddParameter("@EnterTime", UtilityMgr.FormatToFFTime(Now))
             SPBuilder.AddParameter("@ExitTime", UtilityMgr.FormatToFFTime(Now))
             SPBuilder.AddParameter("@BlockContainedMU", BlockContainedMU)
-            SPBuilder.AddParameter("@RetriveAllCreatedBoards", RetriveAllCreatedBoards)
+            SPBuilder.AddParameter("@RetriveAllCreatedBoards", RetrieveAllCreatedBoards)
             SPBuilder.AddParameter("@PanelBoardInfo", PanelBoardInfo)
             SPBuilder.AddParameter("@CrossBoardSeq", CrossBoardSeq)
             SPBuilder.AddParameter("@MinusPOStartQty", MinusPOStartQty)
@@ -149,19 +149,19 @@ Public Class clsDepanel
                 Return UC
             End If
 
-            Dim DTResult As DataSet = SPBuilder.ReturnDataSet
-            Dim targetUnit As Unit = UnitMgr.GetUnit(TopPanelSN, "ANY", "")
-            Dim targetUnit1 As FlexFlow.Unit
+            Dim DSResult As DataSet = SPBuilder.ReturnDataSet
+            Dim topPanelUnit As Unit = UnitMgr.GetUnit(TopPanelSN, "ANY", "")
+            Dim boardUnit As FlexFlow.Unit
 
             ' In top-and-bottom mode the top panel unit leads both collections.
             If ScanTopNBottomPanelSN Then
-                UC.Add(targetUnit)
-                oTmpUnitCol.Add(targetUnit)
+                UC.Add(topPanelUnit)
+                oSecondPanelUnitCol.Add(topPanelUnit)
             End If
 
-            If DTResult.Tables.Count > 0 AndAlso DTResult.Tables(0).Rows.Count > 0 Then
+            If DSResult.Tables.Count > 0 AndAlso DSResult.Tables(0).Rows.Count > 0 Then
 
-                For Each DR As DataRow In DTResult.Tables(0).Rows
+                For Each DR As DataRow In DSResult.Tables(0).Rows
                     Dim SerialNumber As String = ""
                     Dim PrintSeq As Integer
                     With DR
@@ -172,20 +172,20 @@ Public Class clsDepanel
                     ' Rows with an empty serial are skipped. A null column fails the cast and goes
                     ' to the error handler.
                     If Not SerialNumber = "" Then
-                        targetUnit1 = UnitMgr.GetUnit(SerialNumber, "ANY", "")
+                        boardUnit = UnitMgr.GetUnit(SerialNumber, "ANY", "")
 
                         If ScanTopNBottomPanelSN Then
                             ' Boards with print sequence 1 are returned. The others go to the
                             ' second collection.
                             If PrintSeq = 1 Then
-                                UC.Add(targetUnit1)
+                                UC.Add(boardUnit)
                             Else
                                 If ScanTopNBottomPanelSN = True Then
-                                    oTmpUnitCol.Add(targetUnit1)
+                                    oSecondPanelUnitCol.Add(boardUnit)
                                 End If
                             End If
                         Else
-                            UC.Add(targetUnit1)
+                            UC.Add(boardUnit)
                         End If
                     End If
                 Next
@@ -194,19 +194,19 @@ Public Class clsDepanel
             If ScanTopNBottomPanelSN Then
                 ' The second collection is published only when it holds boards besides the top
                 ' panel. For example, the top panel plus 4 boards gives a count of 5.
-                If oTmpUnitCol.Count() > 1 Then
+                If oSecondPanelUnitCol.Count() > 1 Then
                     UtilityMgr.AddCustomData("PrintSequence", 1)
-                    UtilityMgr.AddCustomData("SecondPanel", oTmpUnitCol)
+                    UtilityMgr.AddCustomData("SecondPanel", oSecondPanelUnitCol)
                 End If
 
             End If
 
             SPReturnError = False
             Return UC
-        Catch Exception As FFException
+        Catch objException As FFException
             ' The collection may already hold units added before the failure.
             SPReturnError = True
-            m_ErrorForm.RaiseError(Exception, "", "")
+            m_ErrorForm.RaiseError(objException, "", "")
             Return UC
         Catch ex As System.Exception
             SPReturnError = True
