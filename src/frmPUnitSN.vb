@@ -113,8 +113,8 @@ Partial Public Class frmPUnitSN
     Public Overrides Sub ShowSubForm()
         Try
             Dim ResetBUD As String
-            Dim strTemp1 As String
-            Dim strTemp2 As String
+            Dim AllowResetPN As String
+            Dim AllowResetPO As String
 
             ' All state is cleared before settings are read. GetGlobalSetting adds to the
             ' hashtables by index, and stale entries would make those adds throw.
@@ -129,12 +129,12 @@ Partial Public Class frmPUnitSN
             If m_ScanTopNBottomPanel And IsFillPanel Then
                 btnContinue.Visible = False
                 UtilityMgr.RemoveCustomData("PRINTPANELSERIALNUMBER")
-                Dim prgCount As Integer = CInt(IIf(UtilityMgr.GetCustomData("PrintSequence") Is Nothing, -1, UtilityMgr.GetCustomData("PrintSequence")))
-                If prgCount <> -1 Then
+                Dim printSequence As Integer = CInt(IIf(UtilityMgr.GetCustomData("PrintSequence") Is Nothing, -1, UtilityMgr.GetCustomData("PrintSequence")))
+                If printSequence <> -1 Then
                     Dim objSerialNumberColl As FlexFlow.UnitCollection = CType(UtilityMgr.GetCustomData("SecondPanel"), FlexFlow.UnitCollection)
-                    If prgCount < 2 And Not objSerialNumberColl Is Nothing Then
+                    If printSequence < 2 And Not objSerialNumberColl Is Nothing Then
                         UtilityMgr.AddCustomData("PRINTPANELSERIALNUMBER", objSerialNumberColl)
-                        UtilityMgr.AddCustomData("PrintSequence", prgCount + 1)
+                        UtilityMgr.AddCustomData("PrintSequence", printSequence + 1)
                         btnContinue.Visible = True
                         btnContinue.Text = ConfigurationMgr.GetLabelTextFromCode(6000003)
                         lblUnitSN.Visible = False
@@ -155,17 +155,14 @@ Partial Public Class frmPUnitSN
                 cmdResetBUD.Visible = True
             End If
 
-            strTemp1 = UtilityMgr.GetCustomData("ALLOWRESETPN")
-            strTemp2 = UtilityMgr.GetCustomData("ALLOWRESETPO")
-            If UCase(strTemp1) = "TRUE" Then
+            AllowResetPN = UtilityMgr.GetCustomData("ALLOWRESETPN")
+            AllowResetPO = UtilityMgr.GetCustomData("ALLOWRESETPO")
+            If UCase(AllowResetPN) = "TRUE" Then
                 lblSelectPO.Visible = False
                 lblSelectPN.Visible = True
             End If
 
-            Dim MyMachine As FlexFlow.Machine
-            MyMachine = CType(MyBase.Machine, FlexFlow.Machine)
-
-            If UCase(strTemp2) = "TRUE" Then
+            If UCase(AllowResetPO) = "TRUE" Then
                 lblSelectPN.Visible = False
                 lblSelectPO.Visible = True
             End If
@@ -187,7 +184,7 @@ Partial Public Class frmPUnitSN
     End Sub
 
     ''' <summary>
-    ''' Returns the key's character code. Callers compare it with 13, the Enter key.
+    ''' Returns the key's character code. Callers compare it with Keys.Enter.
     ''' </summary>
     Public Function KeyAscii(ByVal UserKeyArgument As KeyPressEventArgs) As Short
         KeyAscii = CShort(Asc(UserKeyArgument.KeyChar))
@@ -257,9 +254,9 @@ Partial Public Class frmPUnitSN
             Dim strFillPanel As String = UCase(MyBase.Task.GetSetting("FILLPANEL"))
             If strFillPanel = "TRUE" Then
                 IsFillPanel = True
-                Dim strTemp As String = ""
-                strTemp = UCase(MyBase.Task.GetSetting("SKIPGENCROSSSN"))
-                If strTemp.Trim = "TRUE" Then
+                Dim strSkipGenCrossSN As String = ""
+                strSkipGenCrossSN = UCase(MyBase.Task.GetSetting("SKIPGENCROSSSN"))
+                If strSkipGenCrossSN.Trim = "TRUE" Then
                     m_SkipGenCrossBoardSN = True
                 End If
             Else
@@ -301,10 +298,10 @@ Partial Public Class frmPUnitSN
                 Return True
             End If
 
-            Dim strScanPanelOrBoardConsumVerification As String = ""
-            strScanPanelOrBoardConsumVerification = UCase(Me.Task.GetSetting("PanelConsumptionVeri"))
+            Dim strPanelConsumptionVeri As String = ""
+            strPanelConsumptionVeri = UCase(Me.Task.GetSetting("PanelConsumptionVeri"))
 
-            If strScanPanelOrBoardConsumVerification.Trim = "TRUE" Then
+            If strPanelConsumptionVeri.Trim = "TRUE" Then
                 m_ScanTopNBottomPanel = True
             End If
 
@@ -498,19 +495,19 @@ Partial Public Class frmPUnitSN
                 ' The scanned-board layouts store revisions and unit details in the same tables
                 ' the generated layout uses, so the board builders read all of them by the same
                 ' index i.
-                For Each BoardPart In m_ScanBoardPartRevision
-                    m_PanelPartRevisionHT.Add(k, IIf(BoardPart.Value = "*", _
-                                              "", BoardPart.Value))
+                For Each Setting In m_ScanBoardPartRevision
+                    m_PanelPartRevisionHT.Add(k, IIf(Setting.Value = "*", _
+                                              "", Setting.Value))
                     k = k + 1
                 Next
                 k = 0
-                For Each NoOfBoard In m_ScanBoardUnitDetail
-                    m_PanelUnitDetailHT.Add(k, NoOfBoard.Value)
+                For Each Setting In m_ScanBoardUnitDetail
+                    m_PanelUnitDetailHT.Add(k, Setting.Value)
                     k = k + 1
                 Next
                 k = 0
-                For Each NoOfBoard In m_ScanBoardUnitDetailField
-                    m_PanelUnitDetailFieldHT.Add(k, NoOfBoard.Value)
+                For Each Setting In m_ScanBoardUnitDetailField
+                    m_PanelUnitDetailFieldHT.Add(k, Setting.Value)
                     k = k + 1
                 Next
                 'put all condition in hastable
@@ -881,7 +878,7 @@ Partial Public Class frmPUnitSN
                     objLotControlInfor = CType(UtilityMgr.GetCustomData("LotControlInfor"), Hashtable)
                     If objLotControlInfor Is Nothing Then
                         GetProductStructure(m_objUnit.Part)
-                        objLotControlColl = LotControlMgr.GetLotControlInfo(CType(MyBase.Machine, FlexFlow.Machine))
+                        objLotControlColl = LotControlMgr.GetLotControlInfo(MyBase.Machine)
                         objLotControlInfor = New Hashtable
                         For Each objLotControl In objLotControlColl
                             For j = 0 To m_PartHT.Count - 1
@@ -929,17 +926,17 @@ Partial Public Class frmPUnitSN
     Private Sub GetProductStructure(ByVal currPart As Part)
 
         Dim objProductStructure As ProductStructure
-        Dim i As ProductStructure
+        Dim objChild As ProductStructure
         Dim objProductStructureColl As ProductStructureCollection
 
         Try
             objProductStructure = PartMgr.GetProductStructure(currPart)
             objProductStructureColl = objProductStructure.GetChildren
-            For Each i In objProductStructureColl
-                m_PartHT.Add(m_PartCounter, i.PartNumber)
+            For Each objChild In objProductStructureColl
+                m_PartHT.Add(m_PartCounter, objChild.PartNumber)
                 m_PartCounter = m_PartCounter + 1
-                GetProductStructure(i.Part)
-            Next i
+                GetProductStructure(objChild.Part)
+            Next objChild
         Catch objException As FFException
             m_oErrForm.RaiseError(objException, "frmPUnitSN::GetProductStructure", "frmPUnitSN::GetProductStructure")
         Catch exception As Exception
@@ -977,7 +974,7 @@ Partial Public Class frmPUnitSN
 
     Private Sub txtUnitSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUnitSN.KeyPress
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
 
                 If txtUnitSN.Text <> "" And UCase(txtUnitSN.Text) <> "CLOSE BOX" Then
                     ' First Enter in top/bottom mode. The top panel must pass CheckPanel and must
@@ -1835,7 +1832,7 @@ Partial Public Class frmPUnitSN
                 Else
                     ' The scanned board already fills one place, so one fewer is generated. For
                     ' example, 6 per panel gives 5.
-                    m_PanelPartBuilder.Quantity = CInt(NoOfBoard) - 1
+                    m_PanelPartBuilder.Quantity = NoOfBoard - 1
                     If Not PartMgr.GetPart(m_PanelPartHT(i).ToString, m_PanelPartRevisionHT(i).ToString) Is Nothing Then
                         m_PanelPartBuilder.part = PartMgr.GetPart(m_PanelPartHT(i).ToString, m_PanelPartRevisionHT(i).ToString)
                     ElseIf Not MyBase.ProductionOrder Is Nothing Then
@@ -2077,7 +2074,6 @@ Partial Public Class frmPUnitSN
 
     Private Sub txtBottomPanel_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBottomPanel.KeyPress
         Try
-            ' Keys.Enter has the value 13, the same Enter test the top handler uses.
             If Asc(e.KeyChar) = Windows.Forms.Keys.Enter Then
                 m_BottomPanelSN = txtBottomPanel.Text
                 If m_BottomPanelSN <> "" Then
@@ -2137,13 +2133,13 @@ Partial Public Class frmPUnitSN
     ''' boards becomes "8".
     ''' </summary>
     Private Sub DeductCrossBoardQty()
-        Dim intCBToDeduct As Integer = 0
+        Dim intNoOfBoard As Integer = 0
 
         Try
             If m_NumOfCrossBoard > 0 And m_SkipGenCrossBoardSN Then
-                intCBToDeduct = CInt(m_PanelNoOfBoardHT(0).ToString)
-                intCBToDeduct = intCBToDeduct - m_NumOfCrossBoard
-                m_PanelNoOfBoardHT(0) = CStr(intCBToDeduct)
+                intNoOfBoard = CInt(m_PanelNoOfBoardHT(0).ToString)
+                intNoOfBoard = intNoOfBoard - m_NumOfCrossBoard
+                m_PanelNoOfBoardHT(0) = CStr(intNoOfBoard)
             End If
         Catch objException As FFException
             m_oErrForm.RaiseError(objException, "frmPUnitSN::DeductCrossBoardQty", "frmPUnitSN::DeductCrossBoardQty")
