@@ -85,15 +85,10 @@ Public Class frmMultiPackSN
 
 
     ''' <summary>
-    ''' Returns the character code of the key; callers act on 13 (Enter).
+    ''' Returns the character code of the key; callers compare it with Keys.Enter.
     ''' </summary>
     Function KeyAscii(ByVal UserKeyArgument As System.Windows.Forms.KeyPressEventArgs) As Short
-        Dim tempString As String
-        Dim TempAscci As Short
-
-        tempString = UserKeyArgument.KeyChar
-        TempAscci = Asc(tempString)
-        KeyAscii = TempAscci
+        KeyAscii = Asc(UserKeyArgument.KeyChar)
     End Function
 
     Private Sub GetGlobalSetting()
@@ -489,7 +484,7 @@ Public Class frmMultiPackSN
     ''' </summary>
     Private Sub cboPackageSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPackageSN.KeyPress
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
                 If cboPackageSN.Text <> "" Then
                     m_PackageSN = Trim(UCase(cboPackageSN.Text))
                     ' With an empty list the scan is free-form and must be a new SN; with items
@@ -725,7 +720,7 @@ Public Class frmMultiPackSN
     ''' </summary>
     Private Sub cboPalletSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPalletSN.KeyPress
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
                 m_PackageSN = Trim(UCase(cboPalletSN.Text))
                 m_Package = FlexFlow.PackageMgr.GetPackage(m_PackageSN)
                 If CheckPattern(2) Then
