@@ -45,7 +45,7 @@ Public Class frmMultiPackSN
 
 #Region "Set for Multipack"
     Private Sub SetLanguage(Optional ByVal isOpenPackage As Boolean = False)
-        Dim Mod_SN As String
+        Dim changeSNInputName As String
         Try
 
 
@@ -64,9 +64,9 @@ Public Class frmMultiPackSN
                     ' In open-package mode the caption settings come from the second task that
                     ' uses this form. GetTaskSetting upper-cases its result, so the caption shows
                     ' in capitals, and "0" (no such task) leaves the caption unchanged.
-                    Mod_SN = ""
-                    Mod_SN = GetTaskSetting(2, M_MULTIPACKNAME, "CHANGESNINPUTNAME")
-                    If Mod_SN.ToUpper = "TRUE" Then
+                    changeSNInputName = ""
+                    changeSNInputName = GetTaskSetting(2, M_MULTIPACKNAME, "CHANGESNINPUTNAME")
+                    If changeSNInputName.ToUpper = "TRUE" Then
                         .lblPackageSN.Text = GetTaskSetting(2, M_MULTIPACKNAME, "SNTEXTCAPTION")
                     End If
 
@@ -105,7 +105,7 @@ Public Class frmMultiPackSN
     End Sub
 
 
-    Private Sub frmPackageSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMultiPackSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             RemoveHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
             AddHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
@@ -148,7 +148,7 @@ Public Class frmMultiPackSN
                 MyBase.ShowSubForm()
 
                 ' The load routine has no Handles clause and runs only from here.
-                frmPackageSN_Load(Nothing, Nothing)
+                frmMultiPackSN_Load(Nothing, Nothing)
 
             End If
             cboPackageSN.Focus()
@@ -291,7 +291,7 @@ Public Class frmMultiPackSN
     ''' this form, TaskLevel 2 reads from the fourth. The value comes back upper-cased, and "0" is
     ''' returned when nothing matches.
     ''' </summary>
-    Private Function GetTaskSetting(ByVal TaskLevel As Integer, ByVal QualifiedFormName As String, ByVal TaskName As String) As String
+    Private Function GetTaskSetting(ByVal TaskLevel As Integer, ByVal QualifiedFormName As String, ByVal SettingName As String) As String
         ' the TaskLevel refer to 1,2,3... the appearance sequence of the same form names.
 
         Const CurrentModuleName As String = "frmMultiPackSN::GetTaskSetting"
@@ -314,7 +314,7 @@ Public Class frmMultiPackSN
             For counter = 1 To taskGroup.TaskCount
                 If taskGroup.GetCurrentTask().QualifiedFormName = QualifiedFormName Then
                     If currentFrame = TaskLevel Then
-                        Return UCase(taskGroup.GetCurrentTask.GetSetting(TaskName))
+                        Return UCase(taskGroup.GetCurrentTask.GetSetting(SettingName))
                     Else
                         currentFrame = currentFrame + 1
                     End If
@@ -333,7 +333,7 @@ Public Class frmMultiPackSN
     ''' Same walk as GetTaskSetting, but the setting collection is returned as is; with no match the
     ''' result is Nothing.
     ''' </summary>
-    Private Function GetTaskSettingCol(ByVal TaskLevel As Integer, ByVal QualifiedFormName As String, ByVal TaskName As String)
+    Private Function GetTaskSettingCol(ByVal TaskLevel As Integer, ByVal QualifiedFormName As String, ByVal SettingName As String)
         ' the TaskLevel refer to 1,2,3... the appearance sequence of the same form names.
         Const CurrentModuleName As String = "frmMultiPackSN::GetTaskSettingCol"
         Try
@@ -352,7 +352,7 @@ Public Class frmMultiPackSN
             For counter = 1 To taskGroup.TaskCount
                 If taskGroup.GetCurrentTask().QualifiedFormName = QualifiedFormName Then
                     If currentFrame = TaskLevel Then
-                        Return taskGroup.GetCurrentTask.GetSettingCollection(TaskName)
+                        Return taskGroup.GetCurrentTask.GetSettingCollection(SettingName)
                     Else
                         currentFrame = currentFrame + 1
                     End If
@@ -559,7 +559,7 @@ Public Class frmMultiPackSN
 
             Dim openPackages As FlexFlow.PackageCollection
             Dim aPackage, childPackage As FlexFlow.Package
-            Dim cutstationNo As Long
+            Dim palletLevel As Long
 
 
             cboPalletSN.BringToFront()
@@ -579,8 +579,8 @@ Public Class frmMultiPackSN
                     ' GetTaskSetting returns "0" when no second task uses this form, and a
                     ' configured 0, a blank or a non-numeric value give the same result; all fall
                     ' back to level 2.
-                    cutstationNo = Val(GetTaskSetting(2, M_MULTIPACKNAME, "PACKAGELEVEL"))
-                    m_PackageLevel = IIf(cutstationNo = 0, 2, cutstationNo)
+                    palletLevel = Val(GetTaskSetting(2, M_MULTIPACKNAME, "PACKAGELEVEL"))
+                    m_PackageLevel = IIf(palletLevel = 0, 2, palletLevel)
                     SetLanguage(True)
 
                     openPackages = FlexFlow.PackageMgr.GetAllOpenPackages(m_PackageLevel)
@@ -784,8 +784,8 @@ Public Class frmMultiPackSN
             If Not cboPalletSN.Text = "" Then
                     Dim associatedUnitCol As FlexFlow.UnitCollection
                     Dim underUnit As FlexFlow.Unit
-                    Dim underPlanel As FlexFlow.Package
-                    Dim underPalleCol As FlexFlow.PackageCollection
+                    Dim underPackage As FlexFlow.Package
+                    Dim underPackageCol As FlexFlow.PackageCollection
 
                     m_Package = FlexFlow.PackageMgr.GetPackage(cboPalletSN.Text)
                     cmdPackedUnit.BackColor = Color.CornflowerBlue
@@ -805,10 +805,10 @@ Public Class frmMultiPackSN
 
                     Else
                         associatedUnitCol = FlexFlow.PackageMgr.GetChildUnitsFromPackage(m_Package)
-                        underPalleCol = FlexFlow.PackageMgr.GetChildPackagesFromPackage(m_Package)
+                        underPackageCol = FlexFlow.PackageMgr.GetChildPackagesFromPackage(m_Package)
 
-                        For Each underPlanel In underPalleCol
-                            lsbPackedUnit.Items.Add(underPlanel.SerialNumber)
+                        For Each underPackage In underPackageCol
+                            lsbPackedUnit.Items.Add(underPackage.SerialNumber)
                         Next
 
                     End If
