@@ -194,7 +194,6 @@ Public Class frmMultiPackSN
         Try
             Dim PatternCollection As FlexFlow.SettingsCollection
             Dim patternSetting As FlexFlow.SettingsCollection.Setting
-            Dim myenumerator As IEnumerable
             CheckPattern = False
 
             If PackLevel = 2 Then
@@ -205,10 +204,8 @@ Public Class frmMultiPackSN
                 PatternCollection = Task.GetSettingCollection("PACKAGESNPATTERN")
             End If
 
-            myenumerator = PatternCollection
 
-
-            For Each patternSetting In myenumerator
+            For Each patternSetting In PatternCollection
                 ' Both sides are upper-cased, so Like ignores case. In a pattern, # matches one
                 ' digit, ? one character and * any run, so "PK#####" accepts "PK12345". The first
                 ' match wins, and an empty collection gives False.
@@ -427,7 +424,7 @@ Public Class frmMultiPackSN
             ' display panel info for current form.
             For iCount = Task.Order + 1 To taskGroup.TaskCount
                 vtask = taskGroup.Tasks.Item(iCount)
-                If vtask.QualifiedFormName = "Input.frmMultiPackSN" Then
+                If vtask.QualifiedFormName = M_MULTIPACKNAME Then
                     Exit For
                 End If
             Next
