@@ -87,12 +87,10 @@ Public Class frmMultiPackGenSN
         End Try
     End Sub
     ''' <summary>
-    ''' Returns the character code of the key. cboPalletSN_KeyPress uses 13 for Enter.
+    ''' Returns the character code of the key. cboPalletSN_KeyPress compares it with Keys.Enter.
     ''' </summary>
     Public Function KeyAscii(ByVal UserKeyArgument As System.Windows.Forms.KeyPressEventArgs) As Short
-        Dim keyCode As Short = 0
-        keyCode = Asc(UserKeyArgument.KeyChar)
-        Return keyCode
+        Return Asc(UserKeyArgument.KeyChar)
     End Function
     ''' <summary>
     ''' Fields are reset before the settings are read, so nothing carries over from the previous
@@ -769,12 +767,12 @@ Public Class frmMultiPackGenSN
         End Try
     End Sub
     ''' <summary>
-    ''' Enter (code 13) opens the entered pallet the same way the second click does. This path does
+    ''' Enter opens the entered pallet the same way the second click does. This path does
     ''' not show the info panel, does not store "MULTIPACK_PALLET" and does not disable the button.
     ''' </summary>
     Private Sub cboPalletSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPalletSN.KeyPress
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
                 m_PackageSN = Trim(UCase(cboPalletSN.Text))
                 m_Package = FlexFlow.PackageMgr.GetPackage(m_PackageSN)
                 If Not m_Package Is Nothing Then
