@@ -97,8 +97,6 @@ Public Class frmMultiPackGenSN
     ''' unit. Level 0 skips all package handling.
     ''' </summary>
     Public Overrides Sub ShowSubForm()
-        Dim e As EventArgs
-        Dim UnitSN As Object
         Try
             DisposeObject()
             GetGlobalSetting()
@@ -118,9 +116,8 @@ Public Class frmMultiPackGenSN
                     FlexFlow.UtilityMgr.AddCustomData("AUTOGENERATESN", True)
 
                     If FlexFlow.UtilityMgr.GetCustomData("OPENBOXPACKAGE") Is Nothing Then
-                        ' Auto mode generates at once instead of waiting for a click. Both
-                        ' arguments are still Nothing here.
-                        cmdGenSN_Click(UnitSN, e)
+                        ' Auto mode generates at once instead of waiting for a click.
+                        cmdGenSN_Click(Nothing, Nothing)
                     Else
                         ' A pending open-box package is resumed instead of generating a new
                         ' serial.
