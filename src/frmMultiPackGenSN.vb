@@ -28,7 +28,7 @@ Public Class frmMultiPackGenSN
     ''' <summary>
     ''' This has no Handles clause. ShowSubForm calls it directly after the base form is shown.
     ''' </summary>
-    Private Sub frmGenSN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmMultiPackGenSN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             RemoveHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
             AddHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
@@ -131,10 +131,10 @@ Public Class frmMultiPackGenSN
                 End If
 
                 MyBase.ShowSubForm()
-                frmGenSN_Load(Nothing, Nothing)
+                frmMultiPackGenSN_Load(Nothing, Nothing)
             Else
                 MyBase.ShowSubForm()
-                frmGenSN_Load(Nothing, Nothing)
+                frmMultiPackGenSN_Load(Nothing, Nothing)
             End If
 
         Catch oFFEx As FFSystem.FFException
@@ -312,13 +312,13 @@ Public Class frmMultiPackGenSN
     ''' </summary>
     Private Sub SetOpenBoxPackageInfo()
         Dim bfound As Boolean = False
-        Dim childaPackageColl As FlexFlow.PackageCollection
+        Dim childPackageColl As FlexFlow.PackageCollection
         Try
             Dim rootPackage As FlexFlow.Package = FlexFlow.UtilityMgr.GetCustomData("OPENBOXPACKAGE")
-            childaPackageColl = FlexFlow.PackageMgr.GetChildPackagesFromPackage(rootPackage)
+            childPackageColl = FlexFlow.PackageMgr.GetChildPackagesFromPackage(rootPackage)
 
             'this call for the collection of the open package
-            For Each mPackage As FlexFlow.Package In childaPackageColl
+            For Each mPackage As FlexFlow.Package In childPackageColl
                 If mPackage.Status.Description.ToUpper = "OPEN" Then
                     m_Package = mPackage
                     m_GeneratedSN = mPackage.SerialNumber
@@ -401,30 +401,30 @@ Public Class frmMultiPackGenSN
     ''' </summary>
     Private Sub ShowPackInfoPanel(ByVal parentPack As FlexFlow.Package)
         Try
-            Dim pnlInfor As New Panel
+            Dim infoPanel As New Panel
             Dim newclsPackage As New clsPackage
 
-            DisplayInforPanel(pnlInfor)
+            DisplayInforPanel(infoPanel)
             FlexFlow.UtilityMgr.AddCustomData("RESETPACKINFO", True)
             newclsPackage.CurrentPackage = parentPack
             newclsPackage.GetTaskSetting(Me.Task, True)
 
-            newclsPackage.ShowInfoPanel(pnlInfor, Me)
+            newclsPackage.ShowInfoPanel(infoPanel, Me)
 
             Dim currentTaskGroup As FlexFlow.TaskGroup = Me.Task.TaskGroup
-            Dim currenctTask As FlexFlow.Task
+            Dim nextTask As FlexFlow.Task
 
             ' If no later task matches, the last task of the group is used. If this is the last
-            ' task, the loop does not run and currenctTask stays Nothing.
+            ' task, the loop does not run and nextTask stays Nothing.
             For currentIndex As Integer = Me.Task.Order + 1 To currentTaskGroup.TaskCount
-                currenctTask = currentTaskGroup.Tasks(currentIndex)
-                If currenctTask.QualifiedFormName = "Input.frmMultiPackGenSN" Then
+                nextTask = currentTaskGroup.Tasks(currentIndex)
+                If nextTask.QualifiedFormName = "Input.frmMultiPackGenSN" Then
                     Exit For
                 End If
             Next
 
-            newclsPackage.GetTaskSetting(currenctTask, True)
-            newclsPackage.ShowInfoPanel(pnlInfor, Me)
+            newclsPackage.GetTaskSetting(nextTask, True)
+            newclsPackage.ShowInfoPanel(infoPanel, Me)
 
             ResetParentlayout()
         Catch oFFEx As FFSystem.FFException
@@ -556,7 +556,7 @@ Public Class frmMultiPackGenSN
     ''' </summary>
     Private Sub cmdOpenOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOpenOK.Click
         Try
-            Dim _Package As FlexFlow.Package
+            Dim childPackage As FlexFlow.Package
             Dim mPackageColl As FlexFlow.PackageCollection
 
             pnlGenSN.Visible = False
@@ -580,22 +580,22 @@ Public Class frmMultiPackGenSN
                 cboPalletSN.Items.Clear()
                 ' The open list always uses level 2, whatever the configured level is.
                 m_PackageLevel = 2
-                Dim tempPackageColl As FlexFlow.PackageCollection = FlexFlow.PackageMgr.GetAllOpenPackages(m_PackageLevel)
+                Dim openPackageColl As FlexFlow.PackageCollection = FlexFlow.PackageMgr.GetAllOpenPackages(m_PackageLevel)
 
-                If tempPackageColl.Count > 0 Then cboPalletSN.DropDownStyle = ComboBoxStyle.DropDown
+                If openPackageColl.Count > 0 Then cboPalletSN.DropDownStyle = ComboBoxStyle.DropDown
 
                 ' With CHECKLINE on, only packages whose station is on the current station's line
                 ' are listed.
                 If (CType(FlexFlow.ConfigurationMgr.GetStationConfigSetting("CHECKLINE"), Boolean)) Then
-                    Dim tempPackage As FlexFlow.Package
-                    For Each tempPackage In tempPackageColl
-                        If (tempPackage.Station.Line.ID = FlexFlow.StationMgr.CurrentStation.Line.ID) Then
-                            cboPalletSN.Items.Add(tempPackage.SerialNumber)
+                    Dim openPackage As FlexFlow.Package
+                    For Each openPackage In openPackageColl
+                        If (openPackage.Station.Line.ID = FlexFlow.StationMgr.CurrentStation.Line.ID) Then
+                            cboPalletSN.Items.Add(openPackage.SerialNumber)
                         End If
                     Next
                 Else
-                    For Each tempPackage As FlexFlow.Package In tempPackageColl
-                        cboPalletSN.Items.Add(tempPackage.SerialNumber)
+                    For Each openPackage As FlexFlow.Package In openPackageColl
+                        cboPalletSN.Items.Add(openPackage.SerialNumber)
                     Next
                 End If
 
@@ -635,10 +635,10 @@ Public Class frmMultiPackGenSN
                         ShowPackInfoPanel(m_Package)
                         mPackageColl = FlexFlow.PackageMgr.GetChildPackagesFromPackage(m_Package)
                         If mPackageColl Is Nothing = False Then
-                            For Each _Package In mPackageColl
-                                If _Package.Status.Description.ToUpper = "OPEN" Then
-                                    m_PackageLevel = _Package.Stage
-                                    m_Package = _Package
+                            For Each childPackage In mPackageColl
+                                If childPackage.Status.Description.ToUpper = "OPEN" Then
+                                    m_PackageLevel = childPackage.Stage
+                                    m_Package = childPackage
                                     StoreData()
                                     m_Package = FlexFlow.PackageMgr.GetPackage(m_PackageSN)
                                     m_PackageLevel = m_Package.Stage
