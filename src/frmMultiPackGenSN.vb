@@ -28,7 +28,7 @@ Public Class frmMultiPackGenSN
     ''' <summary>
     ''' This has no Handles clause. ShowSubForm calls it directly after the base form is shown.
     ''' </summary>
-    Private Sub frmGenSN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmMultiPackGenSN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             RemoveHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
             AddHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
@@ -87,20 +87,16 @@ Public Class frmMultiPackGenSN
         End Try
     End Sub
     ''' <summary>
-    ''' Returns the character code of the key. cboPalletSN_KeyPress uses 13 for Enter.
+    ''' Returns the character code of the key. cboPalletSN_KeyPress compares it with Keys.Enter.
     ''' </summary>
     Public Function KeyAscii(ByVal UserKeyArgument As System.Windows.Forms.KeyPressEventArgs) As Short
-        Dim keyCode As Short = 0
-        keyCode = Asc(UserKeyArgument.KeyChar)
-        Return keyCode
+        Return Asc(UserKeyArgument.KeyChar)
     End Function
     ''' <summary>
     ''' Fields are reset before the settings are read, so nothing carries over from the previous
     ''' unit. Level 0 skips all package handling.
     ''' </summary>
     Public Overrides Sub ShowSubForm()
-        Dim e As EventArgs
-        Dim UnitSN As Object
         Try
             DisposeObject()
             GetGlobalSetting()
@@ -120,9 +116,8 @@ Public Class frmMultiPackGenSN
                     FlexFlow.UtilityMgr.AddCustomData("AUTOGENERATESN", True)
 
                     If FlexFlow.UtilityMgr.GetCustomData("OPENBOXPACKAGE") Is Nothing Then
-                        ' Auto mode generates at once instead of waiting for a click. Both
-                        ' arguments are still Nothing here.
-                        cmdGenSN_Click(UnitSN, e)
+                        ' Auto mode generates at once instead of waiting for a click.
+                        cmdGenSN_Click(Nothing, Nothing)
                     Else
                         ' A pending open-box package is resumed instead of generating a new
                         ' serial.
@@ -136,10 +131,10 @@ Public Class frmMultiPackGenSN
                 End If
 
                 MyBase.ShowSubForm()
-                frmGenSN_Load(Nothing, Nothing)
+                frmMultiPackGenSN_Load(Nothing, Nothing)
             Else
                 MyBase.ShowSubForm()
-                frmGenSN_Load(Nothing, Nothing)
+                frmMultiPackGenSN_Load(Nothing, Nothing)
             End If
 
         Catch oFFEx As FFSystem.FFException
@@ -317,13 +312,13 @@ Public Class frmMultiPackGenSN
     ''' </summary>
     Private Sub SetOpenBoxPackageInfo()
         Dim bfound As Boolean = False
-        Dim childaPackageColl As FlexFlow.PackageCollection
+        Dim childPackageColl As FlexFlow.PackageCollection
         Try
             Dim rootPackage As FlexFlow.Package = FlexFlow.UtilityMgr.GetCustomData("OPENBOXPACKAGE")
-            childaPackageColl = FlexFlow.PackageMgr.GetChildPackagesFromPackage(rootPackage)
+            childPackageColl = FlexFlow.PackageMgr.GetChildPackagesFromPackage(rootPackage)
 
             'this call for the collection of the open package
-            For Each mPackage As FlexFlow.Package In childaPackageColl
+            For Each mPackage As FlexFlow.Package In childPackageColl
                 If mPackage.Status.Description.ToUpper = "OPEN" Then
                     m_Package = mPackage
                     m_GeneratedSN = mPackage.SerialNumber
@@ -406,30 +401,30 @@ Public Class frmMultiPackGenSN
     ''' </summary>
     Private Sub ShowPackInfoPanel(ByVal parentPack As FlexFlow.Package)
         Try
-            Dim pnlInfor As New Panel
+            Dim infoPanel As New Panel
             Dim newclsPackage As New clsPackage
 
-            DisplayInforPanel(pnlInfor)
+            DisplayInforPanel(infoPanel)
             FlexFlow.UtilityMgr.AddCustomData("RESETPACKINFO", True)
             newclsPackage.CurrentPackage = parentPack
             newclsPackage.GetTaskSetting(Me.Task, True)
 
-            newclsPackage.ShowInfoPanel(pnlInfor, Me)
+            newclsPackage.ShowInfoPanel(infoPanel, Me)
 
             Dim currentTaskGroup As FlexFlow.TaskGroup = Me.Task.TaskGroup
-            Dim currenctTask As FlexFlow.Task
+            Dim nextTask As FlexFlow.Task
 
             ' If no later task matches, the last task of the group is used. If this is the last
-            ' task, the loop does not run and currenctTask stays Nothing.
+            ' task, the loop does not run and nextTask stays Nothing.
             For currentIndex As Integer = Me.Task.Order + 1 To currentTaskGroup.TaskCount
-                currenctTask = currentTaskGroup.Tasks(currentIndex)
-                If currenctTask.QualifiedFormName = "Input.frmMultiPackGenSN" Then
+                nextTask = currentTaskGroup.Tasks(currentIndex)
+                If nextTask.QualifiedFormName = "Input.frmMultiPackGenSN" Then
                     Exit For
                 End If
             Next
 
-            newclsPackage.GetTaskSetting(currenctTask, True)
-            newclsPackage.ShowInfoPanel(pnlInfor, Me)
+            newclsPackage.GetTaskSetting(nextTask, True)
+            newclsPackage.ShowInfoPanel(infoPanel, Me)
 
             ResetParentlayout()
         Catch oFFEx As FFSystem.FFException
@@ -561,7 +556,7 @@ Public Class frmMultiPackGenSN
     ''' </summary>
     Private Sub cmdOpenOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOpenOK.Click
         Try
-            Dim _Package As FlexFlow.Package
+            Dim childPackage As FlexFlow.Package
             Dim mPackageColl As FlexFlow.PackageCollection
 
             pnlGenSN.Visible = False
@@ -585,22 +580,22 @@ Public Class frmMultiPackGenSN
                 cboPalletSN.Items.Clear()
                 ' The open list always uses level 2, whatever the configured level is.
                 m_PackageLevel = 2
-                Dim tempPackageColl As FlexFlow.PackageCollection = FlexFlow.PackageMgr.GetAllOpenPackages(m_PackageLevel)
+                Dim openPackageColl As FlexFlow.PackageCollection = FlexFlow.PackageMgr.GetAllOpenPackages(m_PackageLevel)
 
-                If tempPackageColl.Count > 0 Then cboPalletSN.DropDownStyle = ComboBoxStyle.DropDown
+                If openPackageColl.Count > 0 Then cboPalletSN.DropDownStyle = ComboBoxStyle.DropDown
 
                 ' With CHECKLINE on, only packages whose station is on the current station's line
                 ' are listed.
                 If (CType(FlexFlow.ConfigurationMgr.GetStationConfigSetting("CHECKLINE"), Boolean)) Then
-                    Dim tempPackage As FlexFlow.Package
-                    For Each tempPackage In tempPackageColl
-                        If (tempPackage.Station.Line.ID = FlexFlow.StationMgr.CurrentStation.Line.ID) Then
-                            cboPalletSN.Items.Add(tempPackage.SerialNumber)
+                    Dim openPackage As FlexFlow.Package
+                    For Each openPackage In openPackageColl
+                        If (openPackage.Station.Line.ID = FlexFlow.StationMgr.CurrentStation.Line.ID) Then
+                            cboPalletSN.Items.Add(openPackage.SerialNumber)
                         End If
                     Next
                 Else
-                    For Each tempPackage As FlexFlow.Package In tempPackageColl
-                        cboPalletSN.Items.Add(tempPackage.SerialNumber)
+                    For Each openPackage As FlexFlow.Package In openPackageColl
+                        cboPalletSN.Items.Add(openPackage.SerialNumber)
                     Next
                 End If
 
@@ -640,10 +635,10 @@ Public Class frmMultiPackGenSN
                         ShowPackInfoPanel(m_Package)
                         mPackageColl = FlexFlow.PackageMgr.GetChildPackagesFromPackage(m_Package)
                         If mPackageColl Is Nothing = False Then
-                            For Each _Package In mPackageColl
-                                If _Package.Status.Description.ToUpper = "OPEN" Then
-                                    m_PackageLevel = _Package.Stage
-                                    m_Package = _Package
+                            For Each childPackage In mPackageColl
+                                If childPackage.Status.Description.ToUpper = "OPEN" Then
+                                    m_PackageLevel = childPackage.Stage
+                                    m_Package = childPackage
                                     StoreData()
                                     m_Package = FlexFlow.PackageMgr.GetPackage(m_PackageSN)
                                     m_PackageLevel = m_Package.Stage
@@ -769,12 +764,12 @@ Public Class frmMultiPackGenSN
         End Try
     End Sub
     ''' <summary>
-    ''' Enter (code 13) opens the entered pallet the same way the second click does. This path does
+    ''' Enter opens the entered pallet the same way the second click does. This path does
     ''' not show the info panel, does not store "MULTIPACK_PALLET" and does not disable the button.
     ''' </summary>
     Private Sub cboPalletSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPalletSN.KeyPress
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
                 m_PackageSN = Trim(UCase(cboPalletSN.Text))
                 m_Package = FlexFlow.PackageMgr.GetPackage(m_PackageSN)
                 If Not m_Package Is Nothing Then

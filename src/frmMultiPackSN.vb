@@ -45,7 +45,7 @@ Public Class frmMultiPackSN
 
 #Region "Set for Multipack"
     Private Sub SetLanguage(Optional ByVal isOpenPackage As Boolean = False)
-        Dim Mod_SN As String
+        Dim changeSNInputName As String
         Try
 
 
@@ -64,9 +64,9 @@ Public Class frmMultiPackSN
                     ' In open-package mode the caption settings come from the second task that
                     ' uses this form. GetTaskSetting upper-cases its result, so the caption shows
                     ' in capitals, and "0" (no such task) leaves the caption unchanged.
-                    Mod_SN = ""
-                    Mod_SN = GetTaskSetting(2, M_MULTIPACKNAME, "CHANGESNINPUTNAME")
-                    If Mod_SN.ToUpper = "TRUE" Then
+                    changeSNInputName = ""
+                    changeSNInputName = GetTaskSetting(2, M_MULTIPACKNAME, "CHANGESNINPUTNAME")
+                    If changeSNInputName.ToUpper = "TRUE" Then
                         .lblPackageSN.Text = GetTaskSetting(2, M_MULTIPACKNAME, "SNTEXTCAPTION")
                     End If
 
@@ -85,15 +85,10 @@ Public Class frmMultiPackSN
 
 
     ''' <summary>
-    ''' Returns the character code of the key; callers act on 13 (Enter).
+    ''' Returns the character code of the key; callers compare it with Keys.Enter.
     ''' </summary>
     Function KeyAscii(ByVal UserKeyArgument As System.Windows.Forms.KeyPressEventArgs) As Short
-        Dim tempString As String
-        Dim TempAscci As Short
-
-        tempString = UserKeyArgument.KeyChar
-        TempAscci = Asc(tempString)
-        KeyAscii = TempAscci
+        KeyAscii = Asc(UserKeyArgument.KeyChar)
     End Function
 
     Private Sub GetGlobalSetting()
@@ -110,7 +105,7 @@ Public Class frmMultiPackSN
     End Sub
 
 
-    Private Sub frmPackageSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMultiPackSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             RemoveHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
             AddHandler cboPackageSN.KeyUp, AddressOf AutoCompleteCombo_KeyUp
@@ -153,7 +148,7 @@ Public Class frmMultiPackSN
                 MyBase.ShowSubForm()
 
                 ' The load routine has no Handles clause and runs only from here.
-                frmPackageSN_Load(Nothing, Nothing)
+                frmMultiPackSN_Load(Nothing, Nothing)
 
             End If
             cboPackageSN.Focus()
@@ -199,7 +194,6 @@ Public Class frmMultiPackSN
         Try
             Dim PatternCollection As FlexFlow.SettingsCollection
             Dim patternSetting As FlexFlow.SettingsCollection.Setting
-            Dim myenumerator As IEnumerable
             CheckPattern = False
 
             If PackLevel = 2 Then
@@ -210,10 +204,8 @@ Public Class frmMultiPackSN
                 PatternCollection = Task.GetSettingCollection("PACKAGESNPATTERN")
             End If
 
-            myenumerator = PatternCollection
 
-
-            For Each patternSetting In myenumerator
+            For Each patternSetting In PatternCollection
                 ' Both sides are upper-cased, so Like ignores case. In a pattern, # matches one
                 ' digit, ? one character and * any run, so "PK#####" accepts "PK12345". The first
                 ' match wins, and an empty collection gives False.
@@ -296,7 +288,7 @@ Public Class frmMultiPackSN
     ''' this form, TaskLevel 2 reads from the fourth. The value comes back upper-cased, and "0" is
     ''' returned when nothing matches.
     ''' </summary>
-    Private Function GetTaskSetting(ByVal TaskLevel As Integer, ByVal QualifiedFormName As String, ByVal TaskName As String) As String
+    Private Function GetTaskSetting(ByVal TaskLevel As Integer, ByVal QualifiedFormName As String, ByVal SettingName As String) As String
         ' the TaskLevel refer to 1,2,3... the appearance sequence of the same form names.
 
         Const CurrentModuleName As String = "frmMultiPackSN::GetTaskSetting"
@@ -319,7 +311,7 @@ Public Class frmMultiPackSN
             For counter = 1 To taskGroup.TaskCount
                 If taskGroup.GetCurrentTask().QualifiedFormName = QualifiedFormName Then
                     If currentFrame = TaskLevel Then
-                        Return UCase(taskGroup.GetCurrentTask.GetSetting(TaskName))
+                        Return UCase(taskGroup.GetCurrentTask.GetSetting(SettingName))
                     Else
                         currentFrame = currentFrame + 1
                     End If
@@ -338,7 +330,7 @@ Public Class frmMultiPackSN
     ''' Same walk as GetTaskSetting, but the setting collection is returned as is; with no match the
     ''' result is Nothing.
     ''' </summary>
-    Private Function GetTaskSettingCol(ByVal TaskLevel As Integer, ByVal QualifiedFormName As String, ByVal TaskName As String)
+    Private Function GetTaskSettingCol(ByVal TaskLevel As Integer, ByVal QualifiedFormName As String, ByVal SettingName As String)
         ' the TaskLevel refer to 1,2,3... the appearance sequence of the same form names.
         Const CurrentModuleName As String = "frmMultiPackSN::GetTaskSettingCol"
         Try
@@ -357,7 +349,7 @@ Public Class frmMultiPackSN
             For counter = 1 To taskGroup.TaskCount
                 If taskGroup.GetCurrentTask().QualifiedFormName = QualifiedFormName Then
                     If currentFrame = TaskLevel Then
-                        Return taskGroup.GetCurrentTask.GetSettingCollection(TaskName)
+                        Return taskGroup.GetCurrentTask.GetSettingCollection(SettingName)
                     Else
                         currentFrame = currentFrame + 1
                     End If
@@ -432,7 +424,7 @@ Public Class frmMultiPackSN
             ' display panel info for current form.
             For iCount = Task.Order + 1 To taskGroup.TaskCount
                 vtask = taskGroup.Tasks.Item(iCount)
-                If vtask.QualifiedFormName = "Input.frmMultiPackSN" Then
+                If vtask.QualifiedFormName = M_MULTIPACKNAME Then
                     Exit For
                 End If
             Next
@@ -489,7 +481,7 @@ Public Class frmMultiPackSN
     ''' </summary>
     Private Sub cboPackageSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPackageSN.KeyPress
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
                 If cboPackageSN.Text <> "" Then
                     m_PackageSN = Trim(UCase(cboPackageSN.Text))
                     ' With an empty list the scan is free-form and must be a new SN; with items
@@ -564,7 +556,7 @@ Public Class frmMultiPackSN
 
             Dim openPackages As FlexFlow.PackageCollection
             Dim aPackage, childPackage As FlexFlow.Package
-            Dim cutstationNo As Long
+            Dim palletLevel As Long
 
 
             cboPalletSN.BringToFront()
@@ -584,8 +576,8 @@ Public Class frmMultiPackSN
                     ' GetTaskSetting returns "0" when no second task uses this form, and a
                     ' configured 0, a blank or a non-numeric value give the same result; all fall
                     ' back to level 2.
-                    cutstationNo = Val(GetTaskSetting(2, M_MULTIPACKNAME, "PACKAGELEVEL"))
-                    m_PackageLevel = IIf(cutstationNo = 0, 2, cutstationNo)
+                    palletLevel = Val(GetTaskSetting(2, M_MULTIPACKNAME, "PACKAGELEVEL"))
+                    m_PackageLevel = IIf(palletLevel = 0, 2, palletLevel)
                     SetLanguage(True)
 
                     openPackages = FlexFlow.PackageMgr.GetAllOpenPackages(m_PackageLevel)
@@ -725,7 +717,7 @@ Public Class frmMultiPackSN
     ''' </summary>
     Private Sub cboPalletSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPalletSN.KeyPress
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
                 m_PackageSN = Trim(UCase(cboPalletSN.Text))
                 m_Package = FlexFlow.PackageMgr.GetPackage(m_PackageSN)
                 If CheckPattern(2) Then
@@ -789,8 +781,8 @@ Public Class frmMultiPackSN
             If Not cboPalletSN.Text = "" Then
                     Dim associatedUnitCol As FlexFlow.UnitCollection
                     Dim underUnit As FlexFlow.Unit
-                    Dim underPlanel As FlexFlow.Package
-                    Dim underPalleCol As FlexFlow.PackageCollection
+                    Dim underPackage As FlexFlow.Package
+                    Dim underPackageCol As FlexFlow.PackageCollection
 
                     m_Package = FlexFlow.PackageMgr.GetPackage(cboPalletSN.Text)
                     cmdPackedUnit.BackColor = Color.CornflowerBlue
@@ -810,10 +802,10 @@ Public Class frmMultiPackSN
 
                     Else
                         associatedUnitCol = FlexFlow.PackageMgr.GetChildUnitsFromPackage(m_Package)
-                        underPalleCol = FlexFlow.PackageMgr.GetChildPackagesFromPackage(m_Package)
+                        underPackageCol = FlexFlow.PackageMgr.GetChildPackagesFromPackage(m_Package)
 
-                        For Each underPlanel In underPalleCol
-                            lsbPackedUnit.Items.Add(underPlanel.SerialNumber)
+                        For Each underPackage In underPackageCol
+                            lsbPackedUnit.Items.Add(underPackage.SerialNumber)
                         Next
 
                     End If
