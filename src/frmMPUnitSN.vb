@@ -139,8 +139,8 @@ Public Class frmMPUnitSN
     Private Sub SetLanguage()
         Try
             With Me
-                .lblSelectPN.Text = ConfigurationMgr.GetLabelTextFromCode(CLng(1200222))
-                .lblSelectPO.Text = ConfigurationMgr.GetLabelTextFromCode(CLng(1200221))
+                .lblSelectPN.Text = ConfigurationMgr.GetLabelTextFromCode(1200222)
+                .lblSelectPO.Text = ConfigurationMgr.GetLabelTextFromCode(1200221)
             End With
             Dim objPackage As Package = UtilityMgr.GetCustomData("2")
             m_Package = UtilityMgr.GetCustomData("1")
@@ -148,8 +148,8 @@ Public Class frmMPUnitSN
             ' "2" is absent. It stays hidden otherwise.
             If Not m_Package Is Nothing And Not objPackage Is Nothing Then
                 lblHeader.Visible = True
-                lblHeader.Text = ConfigurationMgr.GetEnglishLabelTextFromCode(CLng(1200126)) & Space(2) & m_Package.SerialNumber & _
-                Space(2) & ConfigurationMgr.GetEnglishLabelTextFromCode(CLng(1200216)) & Space(2) & objPackage.SerialNumber
+                lblHeader.Text = ConfigurationMgr.GetEnglishLabelTextFromCode(1200126) & Space(2) & m_Package.SerialNumber & _
+                Space(2) & ConfigurationMgr.GetEnglishLabelTextFromCode(1200216) & Space(2) & objPackage.SerialNumber
             ElseIf objPackage Is Nothing And Not m_Package Is Nothing Then
                 lblHeader.Visible = True
                 lblHeader.Text = m_Package.SerialNumber
@@ -180,11 +180,11 @@ Public Class frmMPUnitSN
 
             ' The tables above are filled with Add and never cleared. A second run on the same
             ' form instance therefore hits duplicate keys and ends in the catch.
-            m_AllowCreate = UCase(Task.GetSetting(CStr("ALLOWCREATE")))
-            m_CheckLine = UCase(ConfigurationMgr.GetStationConfigSetting(CStr("CHECKLINE")))
-            m_CheckProductionOrder = UCase(ConfigurationMgr.GetStationConfigSetting(CStr("CHECKPRODUCTIONORDER")))
-            strAllowReset = UCase(Task.GetSetting(CStr("STARTTOPO")))
-            m_SNType = UCase(Task.GetSetting(CStr("SERIALNUMBERTYPE")))
+            m_AllowCreate = UCase(Task.GetSetting("ALLOWCREATE"))
+            m_CheckLine = UCase(ConfigurationMgr.GetStationConfigSetting("CHECKLINE"))
+            m_CheckProductionOrder = UCase(ConfigurationMgr.GetStationConfigSetting("CHECKPRODUCTIONORDER"))
+            strAllowReset = UCase(Task.GetSetting("STARTTOPO"))
+            m_SNType = UCase(Task.GetSetting("SERIALNUMBERTYPE"))
 
             m_AllowCreate = "TRUE"
             m_AllowLoopers = "FALSE"
@@ -192,29 +192,29 @@ Public Class frmMPUnitSN
             If m_SNType = "" Then
                 m_SNType = "ANY"
             End If
-            m_CreatePanel = UCase(Task.GetSetting(CStr("PANELTYPE")))
-            m_PanelBoardType = UCase(Task.GetSetting(CStr("GETPANELBOARDTYPE")))
+            m_CreatePanel = UCase(Task.GetSetting("PANELTYPE"))
+            m_PanelBoardType = UCase(Task.GetSetting("GETPANELBOARDTYPE"))
             ' From here on m_CreatePanel holds only "TRUE" or "FALSE", which is what CreatePanel
             ' tests. Any PANELTYPE other than "Scan Panel SN", in any case, means boards are
             ' scanned without a panel serial.
-            If m_CreatePanel = UCase(CStr("Scan Panel SN")) Then
+            If m_CreatePanel = UCase("Scan Panel SN") Then
                 m_CreatePanel = "TRUE"
                 If m_PanelBoardType = "FALSE" Then
-                    m_ScanNoOfBoardSN = Task.GetSettingCollection(CStr("SCANnoOfBOARD"))
-                    m_ScanBoardPart = Task.GetSettingCollection(CStr("SCANBOARDPART"))
-                    m_ScanBoardPartRevision = Task.GetSettingCollection(CStr("SCANBOARDPARTREVISION"))
-                    m_ScanBoardUnitDetail = Task.GetSettingCollection(CStr("ScanBOARDUD"))
-                    m_ScanBoardUnitDetailField = Task.GetSettingCollection(CStr("ScanBOARDUDreserved"))
+                    m_ScanNoOfBoardSN = Task.GetSettingCollection("SCANnoOfBOARD")
+                    m_ScanBoardPart = Task.GetSettingCollection("SCANBOARDPART")
+                    m_ScanBoardPartRevision = Task.GetSettingCollection("SCANBOARDPARTREVISION")
+                    m_ScanBoardUnitDetail = Task.GetSettingCollection("ScanBOARDUD")
+                    m_ScanBoardUnitDetailField = Task.GetSettingCollection("ScanBOARDUDreserved")
                     Status = True
                 Else
-                    m_PanelNoOfBoard = Task.GetSettingCollection(CStr("ScanPNOofBOARD"))
-                    m_PanelPart = Task.GetSettingCollection(CStr("ScanPBoardPART"))
-                    m_PanelPartRevision = Task.GetSettingCollection(CStr("ScanPBoardPARTREVISION"))
-                    m_PanelSNFormat = Task.GetSettingCollection(CStr("ScanPBoardSNFORMAT"))
-                    m_PanelSNMask = Task.GetSettingCollection(CStr("ScanPBoardMASK"))
-                    m_PanelBoardFormat = Task.GetSettingCollection(CStr("ScanPBOARDFORMAT"))
-                    m_PanelUnitDetail = Task.GetSettingCollection(CStr("ScanPBOARDUD"))
-                    m_PanelUnitDetailField = Task.GetSettingCollection(CStr("ScanPBOARDUDreserved"))
+                    m_PanelNoOfBoard = Task.GetSettingCollection("ScanPNOofBOARD")
+                    m_PanelPart = Task.GetSettingCollection("ScanPBoardPART")
+                    m_PanelPartRevision = Task.GetSettingCollection("ScanPBoardPARTREVISION")
+                    m_PanelSNFormat = Task.GetSettingCollection("ScanPBoardSNFORMAT")
+                    m_PanelSNMask = Task.GetSettingCollection("ScanPBoardMASK")
+                    m_PanelBoardFormat = Task.GetSettingCollection("ScanPBOARDFORMAT")
+                    m_PanelUnitDetail = Task.GetSettingCollection("ScanPBOARDUD")
+                    m_PanelUnitDetailField = Task.GetSettingCollection("ScanPBOARDUDreserved")
                     ' Part count, part, revision and SN format are required for generated boards.
                     ' Without them an error is shown and the default task group is reloaded.
                     If m_PanelNoOfBoard.Count() <= 0 Or m_PanelPart.Count() <= 0 Or m_PanelPartRevision.Count() <= 0 Or m_PanelSNFormat.Count() <= 0 Then
@@ -266,16 +266,16 @@ Public Class frmMPUnitSN
                         PanelCount = PanelCount + 1
                     Next
                 End If
-                lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(CLng(1200261))
+                lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(1200261)
             Else
                 m_CreatePanel = "FALSE"
-                m_ScanNoOfBoardSN = Task.GetSettingCollection(CStr("M_SCANBOARD"))
-                m_ScanBoardPart = Task.GetSettingCollection(CStr("M_SCANBOARDPART"))
-                m_ScanBoardPartRevision = Task.GetSettingCollection(CStr("M_SCANBOARDPARTREVISION"))
-                m_ScanBoardUnitDetail = Task.GetSettingCollection(CStr("M_ScanBOARDUD"))
-                m_ScanBoardUnitDetailField = Task.GetSettingCollection(CStr("M_ScanPBOARDUDreserved"))
+                m_ScanNoOfBoardSN = Task.GetSettingCollection("M_SCANBOARD")
+                m_ScanBoardPart = Task.GetSettingCollection("M_SCANBOARDPART")
+                m_ScanBoardPartRevision = Task.GetSettingCollection("M_SCANBOARDPARTREVISION")
+                m_ScanBoardUnitDetail = Task.GetSettingCollection("M_ScanBOARDUD")
+                m_ScanBoardUnitDetailField = Task.GetSettingCollection("M_ScanPBOARDUDreserved")
                 Status = True
-                lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(CLng(1200260))
+                lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(1200260)
             End If
 
             If Status Then
@@ -476,7 +476,7 @@ Public Class frmMPUnitSN
             If m_CheckLine = "TRUE" Then If Not CheckLine() Then Exit Function
             If Not (m_objUnit Is Nothing) Then
                 If m_objUnit.Part.Status.ToString.ToUpper() <> "ACTIVE" Then
-                    m_oErrForm.RaiseError(1000040, m_UnitSN & "- Part: " & m_objUnit.Part.ToString() & "=" & CType(m_objUnit.Part.Status, Object).ToString, "")
+                    m_oErrForm.RaiseError(1000040, m_UnitSN & "- Part: " & m_objUnit.Part.ToString() & "=" & m_objUnit.Part.Status.ToString, "")
                     Exit Function
                 End If
             End If
@@ -535,7 +535,7 @@ Public Class frmMPUnitSN
 
             If m_PanelSerialNumber Is Nothing Then
                 CheckPattern = False
-                Dim AL As SettingsCollection = Task.GetSettingCollection(CStr("UNITPATTERN"))
+                Dim AL As SettingsCollection = Task.GetSettingCollection("UNITPATTERN")
                 Dim setting As SettingsCollection.Setting
                 UtilityMgr.AddCustomData("UNITPATTERN", AL)
                 For Each setting In AL
@@ -832,12 +832,12 @@ Public Class frmMPUnitSN
                     ' Only a box holding at least one unit can be force-closed. A missing or empty
                     ' box gives the same error.
                     If m_Package.CurrentCount > 0 Then
-                        PackageMgr.UpdatePackageStatus(m_Package, CStr("FORCECLOSED"))
-                        UtilityMgr.RemoveCustomData(CStr("PACKAGELEVEL"))
-                        UtilityMgr.RemoveCustomData(CStr("PACKLEVELPACKAGELEVEL"))
+                        PackageMgr.UpdatePackageStatus(m_Package, "FORCECLOSED")
+                        UtilityMgr.RemoveCustomData("PACKAGELEVEL")
+                        UtilityMgr.RemoveCustomData("PACKLEVELPACKAGELEVEL")
                         GeneratedSerialNumber = ""
-                        UtilityMgr.AddCustomData(CStr("Label"), m_Package)
-                        UtilityMgr.AddCustomData(CStr("CloseBox"), CStr("TRUE"))
+                        UtilityMgr.AddCustomData("Label", m_Package)
+                        UtilityMgr.AddCustomData("CloseBox", "TRUE")
                         CloseSubForm()
                     Else
                         m_oErrForm.RaiseError(1000042, "", "")
@@ -861,7 +861,7 @@ Public Class frmMPUnitSN
     Private Function CheckBoardPattern(ByVal BoardSN As String, Optional ByVal Part As String = "") As Boolean
         Try
             CheckBoardPattern = False
-            Dim AL As SettingsCollection = Task.GetSettingCollection(CStr("BOARDUNITPATTERN"))
+            Dim AL As SettingsCollection = Task.GetSettingCollection("BOARDUNITPATTERN")
             Dim setting As SettingsCollection.Setting
             UtilityMgr.AddCustomData("BOARDUNITPATTERN", AL)
             For Each setting In AL
@@ -927,7 +927,7 @@ Public Class frmMPUnitSN
                     m_PanelBuilder.Panel = m_PanelSerialNumber
                     m_PanelBuilder.ProductionOrder = m_PanelSerialNumber.ProductionOrder
                     CreatePanel = True
-                    lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(CLng(1200260))
+                    lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(1200260)
                     ' In scan-board mode the first scan only creates or takes the panel unit. The
                     ' label switches to the board prompt and True keeps the form open for the
                     ' boards.
@@ -962,7 +962,7 @@ Public Class frmMPUnitSN
             ' function returned False.
             If CreatePanel = False Then
                 ' Boolean.ToString gives "True", so this passes the same value as m_StartToPO.
-                Dim UnitCol As UnitCollection = UnitMgr.FillPanel(CType(m_PanelBuilder, PanelBuilder), False, IIf(m_StartToPO.ToString.ToUpper = "TRUE", True, False), False)
+                Dim UnitCol As UnitCollection = UnitMgr.FillPanel(m_PanelBuilder, False, IIf(m_StartToPO.ToString.ToUpper = "TRUE", True, False), False)
                 If UnitCol Is Nothing Then
                     m_booSPPanelError = True
                     CreatePanel = False
