@@ -129,11 +129,10 @@ Public Class frmMPUnitSN
         End Try
     End Sub
     ''' <summary>
-    ''' The caller compares this with 13, the carriage return an Enter key or scanner sends.
+    ''' The caller compares this with Keys.Enter, the carriage return an Enter key or scanner sends.
     ''' </summary>
     Public Function KeyAscii(ByVal UserKeyArgument As System.Windows.Forms.KeyPressEventArgs) As Short
-        Dim UserKey As Char = UserKeyArgument.KeyChar
-        Return Asc(UserKey)
+        Return Asc(UserKeyArgument.KeyChar)
     End Function
 
     Private Sub SetLanguage()
@@ -707,7 +706,7 @@ Public Class frmMPUnitSN
 
     Private Sub txtUnitSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUnitSN.KeyPress
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
                 ' "CLOSE BOX" is matched on the untrimmed text, so leading or trailing spaces send
                 ' it down the serial path instead.
                 If txtUnitSN.Text <> "" And UCase(txtUnitSN.Text) <> "CLOSE BOX" Then
