@@ -170,7 +170,6 @@ Public Class frmMPUnitSN
     Private Function GetGlobalSetting() As Boolean
         Try
             Dim Count As Integer
-            Dim setting As FlexFlow.SettingsCollection.Setting
             Dim PanelCount As Integer
             Dim Status As Boolean = False
             Dim strAllowReset As String
@@ -627,8 +626,6 @@ Public Class frmMPUnitSN
                     Dim lotArray() As String
                     For Count = 0 To lotControlInforHT.Count - 1
                         Dim lvitem As New ListViewItem
-                        Dim newColumn As ColumnHeader
-                        newColumn = New ColumnHeader
                         lottemp = lotControlInforHT(Count)
                         lotArray = Split(lottemp, "|")
                         lvitem.Text = lotArray(0)
