@@ -172,16 +172,16 @@ Public Class frmMPUnitSN
             Dim Count As Integer
             Dim PanelCount As Integer
             Dim Status As Boolean = False
-            Dim strAllowReset As String
-            Dim tmpPYSetting As FlexFlow.SettingsCollection.Setting
-            Dim tmpBDSetting As FlexFlow.SettingsCollection.Setting
+            Dim strStartToPO As String
+            Dim panelSetting As FlexFlow.SettingsCollection.Setting
+            Dim boardSetting As FlexFlow.SettingsCollection.Setting
 
             ' The tables above are filled with Add and never cleared. A second run on the same
             ' form instance therefore hits duplicate keys and ends in the catch.
             m_AllowCreate = UCase(Task.GetSetting("ALLOWCREATE"))
             m_CheckLine = UCase(ConfigurationMgr.GetStationConfigSetting("CHECKLINE"))
             m_CheckProductionOrder = UCase(ConfigurationMgr.GetStationConfigSetting("CHECKPRODUCTIONORDER"))
-            strAllowReset = UCase(Task.GetSetting("STARTTOPO"))
+            strStartToPO = UCase(Task.GetSetting("STARTTOPO"))
             m_SNType = UCase(Task.GetSetting("SERIALNUMBERTYPE"))
 
             m_AllowCreate = "TRUE"
@@ -224,43 +224,43 @@ Public Class frmMPUnitSN
                     ' order. Entry i of every table describes the same panel part, so the
                     ' collections must list parts in the same order.
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelNoOfBoard
-                        m_PanelNoOfBoardHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelNoOfBoard
+                        m_PanelNoOfBoardHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelPart
-                        m_PanelPartHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelPart
+                        m_PanelPartHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelPartRevision
-                        m_PanelPartRevisionHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelPartRevision
+                        m_PanelPartRevisionHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelSNFormat
-                        m_PanelSNFormatHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelSNFormat
+                        m_PanelSNFormatHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelSNMask
-                        m_PanelSNMaskHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelSNMask
+                        m_PanelSNMaskHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelBoardFormat
-                        m_PanelBoardFormatHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelBoardFormat
+                        m_PanelBoardFormatHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelUnitDetail
-                        m_PanelUnitDetailHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelUnitDetail
+                        m_PanelUnitDetailHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelUnitDetailField
-                        m_PanelUnitDetailFieldHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelUnitDetailField
+                        m_PanelUnitDetailFieldHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                 End If
@@ -286,30 +286,30 @@ Public Class frmMPUnitSN
                     Return False
                 End If
                 Count = 0
-                For Each tmpBDSetting In m_ScanNoOfBoardSN
-                    m_NoOfBoardHT.Add(Count, tmpBDSetting.Value)
+                For Each boardSetting In m_ScanNoOfBoardSN
+                    m_NoOfBoardHT.Add(Count, boardSetting.Value)
                     Count = Count + 1
                 Next
                 Count = 0
-                For Each tmpBDSetting In m_ScanBoardPart
-                    m_BoardPartHT.Add(Count, tmpBDSetting.Value)
+                For Each boardSetting In m_ScanBoardPart
+                    m_BoardPartHT.Add(Count, boardSetting.Value)
                     Count = Count + 1
                 Next
                 Count = 0
                 ' The scan-board revision and unit-detail settings go into the m_Panel* tables, so
                 ' both modes read revisions and unit details from the same tables.
-                For Each tmpBDSetting In m_ScanBoardPartRevision
-                    m_PanelPartRevisionHT.Add(Count, tmpBDSetting.Value)
+                For Each boardSetting In m_ScanBoardPartRevision
+                    m_PanelPartRevisionHT.Add(Count, boardSetting.Value)
                     Count = Count + 1
                 Next
                 Count = 0
-                For Each tmpBDSetting In m_ScanBoardUnitDetail
-                    m_PanelUnitDetailHT.Add(Count, tmpBDSetting.Value)
+                For Each boardSetting In m_ScanBoardUnitDetail
+                    m_PanelUnitDetailHT.Add(Count, boardSetting.Value)
                     Count = Count + 1
                 Next
                 Count = 0
-                For Each tmpBDSetting In m_ScanBoardUnitDetailField
-                    m_PanelUnitDetailFieldHT.Add(Count, tmpBDSetting.Value)
+                For Each boardSetting In m_ScanBoardUnitDetailField
+                    m_PanelUnitDetailFieldHT.Add(Count, boardSetting.Value)
                     Count = Count + 1
                 Next
 
@@ -326,7 +326,7 @@ Public Class frmMPUnitSN
 
             ' Units start to the production order only when STARTTOPO is TRUE and creation is
             ' allowed.
-            If strAllowReset = "TRUE" And m_AllowCreate = "TRUE" Then
+            If strStartToPO = "TRUE" And m_AllowCreate = "TRUE" Then
                 m_StartToPO = True
             Else
                 m_StartToPO = False
@@ -533,10 +533,10 @@ Public Class frmMPUnitSN
 
             If m_PanelSerialNumber Is Nothing Then
                 CheckPattern = False
-                Dim AL As SettingsCollection = Task.GetSettingCollection("UNITPATTERN")
+                Dim unitPatterns As SettingsCollection = Task.GetSettingCollection("UNITPATTERN")
                 Dim setting As SettingsCollection.Setting
-                UtilityMgr.AddCustomData("UNITPATTERN", AL)
-                For Each setting In AL
+                UtilityMgr.AddCustomData("UNITPATTERN", unitPatterns)
+                For Each setting In unitPatterns
                     ' Uses the VB Like operator with both sides upper-cased, so "ab####*" matches
                     ' "AB1234X". An empty UNITPATTERN collection rejects every serial.
                     If m_UnitSN.ToUpper Like setting.Value.ToUpper Then Return True
@@ -622,12 +622,12 @@ Public Class frmMPUnitSN
                             Next PartIndex
                         Next
                     End If
-                    Dim lottemp As String
+                    Dim lotEntry As String
                     Dim lotArray() As String
                     For Count = 0 To lotControlInforHT.Count - 1
                         Dim lvitem As New ListViewItem
-                        lottemp = lotControlInforHT(Count)
-                        lotArray = Split(lottemp, "|")
+                        lotEntry = lotControlInforHT(Count)
+                        lotArray = Split(lotEntry, "|")
                         lvitem.Text = lotArray(0)
                         lvitem.SubItems.Add(lotArray(1))
                         lvitem.SubItems.Add(lotArray(2))
@@ -857,10 +857,10 @@ Public Class frmMPUnitSN
     Private Function CheckBoardPattern(ByVal BoardSN As String, Optional ByVal Part As String = "") As Boolean
         Try
             CheckBoardPattern = False
-            Dim AL As SettingsCollection = Task.GetSettingCollection("BOARDUNITPATTERN")
+            Dim boardPatterns As SettingsCollection = Task.GetSettingCollection("BOARDUNITPATTERN")
             Dim setting As SettingsCollection.Setting
-            UtilityMgr.AddCustomData("BOARDUNITPATTERN", AL)
-            For Each setting In AL
+            UtilityMgr.AddCustomData("BOARDUNITPATTERN", boardPatterns)
+            For Each setting In boardPatterns
                 If BoardSN.ToUpper Like setting.Value.ToUpper Then Return True
             Next
         Catch ex As FFException
