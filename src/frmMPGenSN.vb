@@ -339,7 +339,6 @@ Public Class frmMPGenSN
     ''' </summary>
     Private Function CreateUnit(ByVal NoOfSN As Integer) As Boolean
         Try
-            Dim ht As New Hashtable
 
             CreateUnit = False
 
@@ -487,8 +486,8 @@ Public Class frmMPGenSN
                             HTValue.Add(i, Unit.ID)
                         End If
                     ElseIf SNTempItem.Value.ToUpper = "PACKAGEID" Then
-                        If Not CType(Packages(1), FlexFlow.Package) Is Nothing Then
-                            HTValue.Add(i, CType(Packages(1), FlexFlow.Package).ID)
+                        If Not Packages(1) Is Nothing Then
+                            HTValue.Add(i, Packages(1).ID)
                         End If
                     Else
                         HTValue.Add(i, SNTempItem.Value)
