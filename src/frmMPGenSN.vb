@@ -74,17 +74,17 @@ Public Class frmMPGenSN
             Dim NoOfSN As Integer
 
             'Start_CheckSNQty
-            Dim IsCreateRequired As String
+            Dim SNQty As String
 
             ' SNQTY holds how many units are still to be made. If it is positive, one unit is
             ' created and the form closes before the operator sees it. For example, entering 3
             ' stores 2, and the next load creates a unit and stores 1.
-            IsCreateRequired = CStr(FlexFlow.UtilityMgr.GetCustomData("SNQTY"))
+            SNQty = CStr(FlexFlow.UtilityMgr.GetCustomData("SNQTY"))
 
-            If Not IsCreateRequired Is Nothing Then
+            If Not SNQty Is Nothing Then
                 ' CInt throws on non-numeric text, which the catch below reports.
-                If CInt(IsCreateRequired) > 0 Then
-                    NoOfSN = CInt(IsCreateRequired)
+                If CInt(SNQty) > 0 Then
+                    NoOfSN = CInt(SNQty)
 
                     If CreateUnit(NoOfSN) Then
                         CloseSubForm()
@@ -243,18 +243,18 @@ Public Class frmMPGenSN
 
                 If Not Part Is Nothing Then
                     Dim oPartDetailCol As DetailCollection
-                    Dim result As Detail
+                    Dim oDetail As Detail
 
                     oPartDetailCol = Part.Details
 
                     If oPartDetailCol.Count > 0 Then
 
-                        For Each result In oPartDetailCol
+                        For Each oDetail In oPartDetailCol
                             ' A Like pattern, so wildcards in SNBYATTRIBUTE match. When several
                             ' details match, the last one wins. When none match, the SNFORMAT
                             ' setting is kept.
-                            If result.Key.ToUpper Like m_SNByAttribute.ToUpper Then
-                                m_SNFormat = result.Value
+                            If oDetail.Key.ToUpper Like m_SNByAttribute.ToUpper Then
+                                m_SNFormat = oDetail.Value
                             End If
                         Next
                     End If
@@ -437,15 +437,15 @@ Public Class frmMPGenSN
     Private Function GetNewSN() As String
         Try
             Dim AllDetail As New XMLDetailBuilder
-            Dim SNTempCol As New SettingsCollection
-            Dim TempItemCol As New SettingsCollection
+            Dim SNNameCol As New SettingsCollection
+            Dim SNValueCol As New SettingsCollection
             Dim HTKey As New Hashtable
             Dim HTValue As New Hashtable
             Dim i As Integer = 0
             Dim SerialNumberObj As FlexFlow.SerialNumber
             Dim oPart As Part
             Dim po As ProductionOrder
-            Dim SNTempItem As SettingsCollection.Setting
+            Dim SNSettingItem As SettingsCollection.Setting
             GetNewSN = ""
             i = 0
             po = ProductionOrder
@@ -462,35 +462,35 @@ Public Class frmMPGenSN
             End If
 
             If Not AllDetail Is Nothing Then
-                SNTempCol = Task.GetSettingCollection("CUSTOMSNSETTINGNAME")
-                TempItemCol = Task.GetSettingCollection("CUSTOMSNSETTINGVALUE")
+                SNNameCol = Task.GetSettingCollection("CUSTOMSNSETTINGNAME")
+                SNValueCol = Task.GetSettingCollection("CUSTOMSNSETTINGVALUE")
 
                 ' Names and values are paired by position, so both lists must be the same length.
-                If TempItemCol.Count <> SNTempCol.Count Then
+                If SNValueCol.Count <> SNNameCol.Count Then
                     GetNewSN = ""
                     Exit Function
                 End If
 
-                For Each SNTempItem In SNTempCol
-                    HTKey.Add(i, SNTempItem.Value)
+                For Each SNSettingItem In SNNameCol
+                    HTKey.Add(i, SNSettingItem.Value)
                     i = i + 1
                 Next
 
                 i = 0
-                For Each SNTempItem In TempItemCol
+                For Each SNSettingItem In SNValueCol
                     ' The tokens UNITID and PACKAGEID stand for the current unit's ID and the
                     ' first package's ID. If that object is missing, no value is stored for the
                     ' index and the detail is added without one.
-                    If SNTempItem.Value.ToUpper = "UNITID" Then
+                    If SNSettingItem.Value.ToUpper = "UNITID" Then
                         If Not Unit Is Nothing Then
                             HTValue.Add(i, Unit.ID)
                         End If
-                    ElseIf SNTempItem.Value.ToUpper = "PACKAGEID" Then
+                    ElseIf SNSettingItem.Value.ToUpper = "PACKAGEID" Then
                         If Not Packages(1) Is Nothing Then
                             HTValue.Add(i, Packages(1).ID)
                         End If
                     Else
-                        HTValue.Add(i, SNTempItem.Value)
+                        HTValue.Add(i, SNSettingItem.Value)
                     End If
 
                     i = i + 1
