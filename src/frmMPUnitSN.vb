@@ -129,18 +129,17 @@ Public Class frmMPUnitSN
         End Try
     End Sub
     ''' <summary>
-    ''' The caller compares this with 13, the carriage return an Enter key or scanner sends.
+    ''' The caller compares this with Keys.Enter, the carriage return an Enter key or scanner sends.
     ''' </summary>
     Public Function KeyAscii(ByVal UserKeyArgument As System.Windows.Forms.KeyPressEventArgs) As Short
-        Dim UserKey As Char = UserKeyArgument.KeyChar
-        Return Asc(UserKey)
+        Return Asc(UserKeyArgument.KeyChar)
     End Function
 
     Private Sub SetLanguage()
         Try
             With Me
-                .lblSelectPN.Text = ConfigurationMgr.GetLabelTextFromCode(CLng(1200222))
-                .lblSelectPO.Text = ConfigurationMgr.GetLabelTextFromCode(CLng(1200221))
+                .lblSelectPN.Text = ConfigurationMgr.GetLabelTextFromCode(1200222)
+                .lblSelectPO.Text = ConfigurationMgr.GetLabelTextFromCode(1200221)
             End With
             Dim objPackage As Package = UtilityMgr.GetCustomData("2")
             m_Package = UtilityMgr.GetCustomData("1")
@@ -148,8 +147,8 @@ Public Class frmMPUnitSN
             ' "2" is absent. It stays hidden otherwise.
             If Not m_Package Is Nothing And Not objPackage Is Nothing Then
                 lblHeader.Visible = True
-                lblHeader.Text = ConfigurationMgr.GetEnglishLabelTextFromCode(CLng(1200126)) & Space(2) & m_Package.SerialNumber & _
-                Space(2) & ConfigurationMgr.GetEnglishLabelTextFromCode(CLng(1200216)) & Space(2) & objPackage.SerialNumber
+                lblHeader.Text = ConfigurationMgr.GetEnglishLabelTextFromCode(1200126) & Space(2) & m_Package.SerialNumber & _
+                Space(2) & ConfigurationMgr.GetEnglishLabelTextFromCode(1200216) & Space(2) & objPackage.SerialNumber
             ElseIf objPackage Is Nothing And Not m_Package Is Nothing Then
                 lblHeader.Visible = True
                 lblHeader.Text = m_Package.SerialNumber
@@ -171,20 +170,19 @@ Public Class frmMPUnitSN
     Private Function GetGlobalSetting() As Boolean
         Try
             Dim Count As Integer
-            Dim setting As FlexFlow.SettingsCollection.Setting
             Dim PanelCount As Integer
             Dim Status As Boolean = False
-            Dim strAllowReset As String
-            Dim tmpPYSetting As FlexFlow.SettingsCollection.Setting
-            Dim tmpBDSetting As FlexFlow.SettingsCollection.Setting
+            Dim strStartToPO As String
+            Dim panelSetting As FlexFlow.SettingsCollection.Setting
+            Dim boardSetting As FlexFlow.SettingsCollection.Setting
 
             ' The tables above are filled with Add and never cleared. A second run on the same
             ' form instance therefore hits duplicate keys and ends in the catch.
-            m_AllowCreate = UCase(Task.GetSetting(CStr("ALLOWCREATE")))
-            m_CheckLine = UCase(ConfigurationMgr.GetStationConfigSetting(CStr("CHECKLINE")))
-            m_CheckProductionOrder = UCase(ConfigurationMgr.GetStationConfigSetting(CStr("CHECKPRODUCTIONORDER")))
-            strAllowReset = UCase(Task.GetSetting(CStr("STARTTOPO")))
-            m_SNType = UCase(Task.GetSetting(CStr("SERIALNUMBERTYPE")))
+            m_AllowCreate = UCase(Task.GetSetting("ALLOWCREATE"))
+            m_CheckLine = UCase(ConfigurationMgr.GetStationConfigSetting("CHECKLINE"))
+            m_CheckProductionOrder = UCase(ConfigurationMgr.GetStationConfigSetting("CHECKPRODUCTIONORDER"))
+            strStartToPO = UCase(Task.GetSetting("STARTTOPO"))
+            m_SNType = UCase(Task.GetSetting("SERIALNUMBERTYPE"))
 
             m_AllowCreate = "TRUE"
             m_AllowLoopers = "FALSE"
@@ -192,29 +190,29 @@ Public Class frmMPUnitSN
             If m_SNType = "" Then
                 m_SNType = "ANY"
             End If
-            m_CreatePanel = UCase(Task.GetSetting(CStr("PANELTYPE")))
-            m_PanelBoardType = UCase(Task.GetSetting(CStr("GETPANELBOARDTYPE")))
+            m_CreatePanel = UCase(Task.GetSetting("PANELTYPE"))
+            m_PanelBoardType = UCase(Task.GetSetting("GETPANELBOARDTYPE"))
             ' From here on m_CreatePanel holds only "TRUE" or "FALSE", which is what CreatePanel
             ' tests. Any PANELTYPE other than "Scan Panel SN", in any case, means boards are
             ' scanned without a panel serial.
-            If m_CreatePanel = UCase(CStr("Scan Panel SN")) Then
+            If m_CreatePanel = UCase("Scan Panel SN") Then
                 m_CreatePanel = "TRUE"
                 If m_PanelBoardType = "FALSE" Then
-                    m_ScanNoOfBoardSN = Task.GetSettingCollection(CStr("SCANnoOfBOARD"))
-                    m_ScanBoardPart = Task.GetSettingCollection(CStr("SCANBOARDPART"))
-                    m_ScanBoardPartRevision = Task.GetSettingCollection(CStr("SCANBOARDPARTREVISION"))
-                    m_ScanBoardUnitDetail = Task.GetSettingCollection(CStr("ScanBOARDUD"))
-                    m_ScanBoardUnitDetailField = Task.GetSettingCollection(CStr("ScanBOARDUDreserved"))
+                    m_ScanNoOfBoardSN = Task.GetSettingCollection("SCANnoOfBOARD")
+                    m_ScanBoardPart = Task.GetSettingCollection("SCANBOARDPART")
+                    m_ScanBoardPartRevision = Task.GetSettingCollection("SCANBOARDPARTREVISION")
+                    m_ScanBoardUnitDetail = Task.GetSettingCollection("ScanBOARDUD")
+                    m_ScanBoardUnitDetailField = Task.GetSettingCollection("ScanBOARDUDreserved")
                     Status = True
                 Else
-                    m_PanelNoOfBoard = Task.GetSettingCollection(CStr("ScanPNOofBOARD"))
-                    m_PanelPart = Task.GetSettingCollection(CStr("ScanPBoardPART"))
-                    m_PanelPartRevision = Task.GetSettingCollection(CStr("ScanPBoardPARTREVISION"))
-                    m_PanelSNFormat = Task.GetSettingCollection(CStr("ScanPBoardSNFORMAT"))
-                    m_PanelSNMask = Task.GetSettingCollection(CStr("ScanPBoardMASK"))
-                    m_PanelBoardFormat = Task.GetSettingCollection(CStr("ScanPBOARDFORMAT"))
-                    m_PanelUnitDetail = Task.GetSettingCollection(CStr("ScanPBOARDUD"))
-                    m_PanelUnitDetailField = Task.GetSettingCollection(CStr("ScanPBOARDUDreserved"))
+                    m_PanelNoOfBoard = Task.GetSettingCollection("ScanPNOofBOARD")
+                    m_PanelPart = Task.GetSettingCollection("ScanPBoardPART")
+                    m_PanelPartRevision = Task.GetSettingCollection("ScanPBoardPARTREVISION")
+                    m_PanelSNFormat = Task.GetSettingCollection("ScanPBoardSNFORMAT")
+                    m_PanelSNMask = Task.GetSettingCollection("ScanPBoardMASK")
+                    m_PanelBoardFormat = Task.GetSettingCollection("ScanPBOARDFORMAT")
+                    m_PanelUnitDetail = Task.GetSettingCollection("ScanPBOARDUD")
+                    m_PanelUnitDetailField = Task.GetSettingCollection("ScanPBOARDUDreserved")
                     ' Part count, part, revision and SN format are required for generated boards.
                     ' Without them an error is shown and the default task group is reloaded.
                     If m_PanelNoOfBoard.Count() <= 0 Or m_PanelPart.Count() <= 0 Or m_PanelPartRevision.Count() <= 0 Or m_PanelSNFormat.Count() <= 0 Then
@@ -226,56 +224,56 @@ Public Class frmMPUnitSN
                     ' order. Entry i of every table describes the same panel part, so the
                     ' collections must list parts in the same order.
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelNoOfBoard
-                        m_PanelNoOfBoardHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelNoOfBoard
+                        m_PanelNoOfBoardHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelPart
-                        m_PanelPartHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelPart
+                        m_PanelPartHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelPartRevision
-                        m_PanelPartRevisionHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelPartRevision
+                        m_PanelPartRevisionHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelSNFormat
-                        m_PanelSNFormatHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelSNFormat
+                        m_PanelSNFormatHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelSNMask
-                        m_PanelSNMaskHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelSNMask
+                        m_PanelSNMaskHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelBoardFormat
-                        m_PanelBoardFormatHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelBoardFormat
+                        m_PanelBoardFormatHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelUnitDetail
-                        m_PanelUnitDetailHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelUnitDetail
+                        m_PanelUnitDetailHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                     PanelCount = 0
-                    For Each tmpPYSetting In m_PanelUnitDetailField
-                        m_PanelUnitDetailFieldHT.Add(PanelCount, tmpPYSetting.Value)
+                    For Each panelSetting In m_PanelUnitDetailField
+                        m_PanelUnitDetailFieldHT.Add(PanelCount, panelSetting.Value)
                         PanelCount = PanelCount + 1
                     Next
                 End If
-                lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(CLng(1200261))
+                lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(1200261)
             Else
                 m_CreatePanel = "FALSE"
-                m_ScanNoOfBoardSN = Task.GetSettingCollection(CStr("M_SCANBOARD"))
-                m_ScanBoardPart = Task.GetSettingCollection(CStr("M_SCANBOARDPART"))
-                m_ScanBoardPartRevision = Task.GetSettingCollection(CStr("M_SCANBOARDPARTREVISION"))
-                m_ScanBoardUnitDetail = Task.GetSettingCollection(CStr("M_ScanBOARDUD"))
-                m_ScanBoardUnitDetailField = Task.GetSettingCollection(CStr("M_ScanPBOARDUDreserved"))
+                m_ScanNoOfBoardSN = Task.GetSettingCollection("M_SCANBOARD")
+                m_ScanBoardPart = Task.GetSettingCollection("M_SCANBOARDPART")
+                m_ScanBoardPartRevision = Task.GetSettingCollection("M_SCANBOARDPARTREVISION")
+                m_ScanBoardUnitDetail = Task.GetSettingCollection("M_ScanBOARDUD")
+                m_ScanBoardUnitDetailField = Task.GetSettingCollection("M_ScanPBOARDUDreserved")
                 Status = True
-                lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(CLng(1200260))
+                lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(1200260)
             End If
 
             If Status Then
@@ -288,30 +286,30 @@ Public Class frmMPUnitSN
                     Return False
                 End If
                 Count = 0
-                For Each tmpBDSetting In m_ScanNoOfBoardSN
-                    m_NoOfBoardHT.Add(Count, tmpBDSetting.Value)
+                For Each boardSetting In m_ScanNoOfBoardSN
+                    m_NoOfBoardHT.Add(Count, boardSetting.Value)
                     Count = Count + 1
                 Next
                 Count = 0
-                For Each tmpBDSetting In m_ScanBoardPart
-                    m_BoardPartHT.Add(Count, tmpBDSetting.Value)
+                For Each boardSetting In m_ScanBoardPart
+                    m_BoardPartHT.Add(Count, boardSetting.Value)
                     Count = Count + 1
                 Next
                 Count = 0
                 ' The scan-board revision and unit-detail settings go into the m_Panel* tables, so
                 ' both modes read revisions and unit details from the same tables.
-                For Each tmpBDSetting In m_ScanBoardPartRevision
-                    m_PanelPartRevisionHT.Add(Count, tmpBDSetting.Value)
+                For Each boardSetting In m_ScanBoardPartRevision
+                    m_PanelPartRevisionHT.Add(Count, boardSetting.Value)
                     Count = Count + 1
                 Next
                 Count = 0
-                For Each tmpBDSetting In m_ScanBoardUnitDetail
-                    m_PanelUnitDetailHT.Add(Count, tmpBDSetting.Value)
+                For Each boardSetting In m_ScanBoardUnitDetail
+                    m_PanelUnitDetailHT.Add(Count, boardSetting.Value)
                     Count = Count + 1
                 Next
                 Count = 0
-                For Each tmpBDSetting In m_ScanBoardUnitDetailField
-                    m_PanelUnitDetailFieldHT.Add(Count, tmpBDSetting.Value)
+                For Each boardSetting In m_ScanBoardUnitDetailField
+                    m_PanelUnitDetailFieldHT.Add(Count, boardSetting.Value)
                     Count = Count + 1
                 Next
 
@@ -328,7 +326,7 @@ Public Class frmMPUnitSN
 
             ' Units start to the production order only when STARTTOPO is TRUE and creation is
             ' allowed.
-            If strAllowReset = "TRUE" And m_AllowCreate = "TRUE" Then
+            If strStartToPO = "TRUE" And m_AllowCreate = "TRUE" Then
                 m_StartToPO = True
             Else
                 m_StartToPO = False
@@ -476,7 +474,7 @@ Public Class frmMPUnitSN
             If m_CheckLine = "TRUE" Then If Not CheckLine() Then Exit Function
             If Not (m_objUnit Is Nothing) Then
                 If m_objUnit.Part.Status.ToString.ToUpper() <> "ACTIVE" Then
-                    m_oErrForm.RaiseError(1000040, m_UnitSN & "- Part: " & m_objUnit.Part.ToString() & "=" & CType(m_objUnit.Part.Status, Object).ToString, "")
+                    m_oErrForm.RaiseError(1000040, m_UnitSN & "- Part: " & m_objUnit.Part.ToString() & "=" & m_objUnit.Part.Status.ToString, "")
                     Exit Function
                 End If
             End If
@@ -535,10 +533,10 @@ Public Class frmMPUnitSN
 
             If m_PanelSerialNumber Is Nothing Then
                 CheckPattern = False
-                Dim AL As SettingsCollection = Task.GetSettingCollection(CStr("UNITPATTERN"))
+                Dim unitPatterns As SettingsCollection = Task.GetSettingCollection("UNITPATTERN")
                 Dim setting As SettingsCollection.Setting
-                UtilityMgr.AddCustomData("UNITPATTERN", AL)
-                For Each setting In AL
+                UtilityMgr.AddCustomData("UNITPATTERN", unitPatterns)
+                For Each setting In unitPatterns
                     ' Uses the VB Like operator with both sides upper-cased, so "ab####*" matches
                     ' "AB1234X". An empty UNITPATTERN collection rejects every serial.
                     If m_UnitSN.ToUpper Like setting.Value.ToUpper Then Return True
@@ -624,14 +622,12 @@ Public Class frmMPUnitSN
                             Next PartIndex
                         Next
                     End If
-                    Dim lottemp As String
+                    Dim lotEntry As String
                     Dim lotArray() As String
                     For Count = 0 To lotControlInforHT.Count - 1
                         Dim lvitem As New ListViewItem
-                        Dim newColumn As ColumnHeader
-                        newColumn = New ColumnHeader
-                        lottemp = lotControlInforHT(Count)
-                        lotArray = Split(lottemp, "|")
+                        lotEntry = lotControlInforHT(Count)
+                        lotArray = Split(lotEntry, "|")
                         lvitem.Text = lotArray(0)
                         lvitem.SubItems.Add(lotArray(1))
                         lvitem.SubItems.Add(lotArray(2))
@@ -707,7 +703,7 @@ Public Class frmMPUnitSN
 
     Private Sub txtUnitSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUnitSN.KeyPress
         Try
-            If KeyAscii(e) = 13 Then
+            If KeyAscii(e) = Keys.Enter Then
                 ' "CLOSE BOX" is matched on the untrimmed text, so leading or trailing spaces send
                 ' it down the serial path instead.
                 If txtUnitSN.Text <> "" And UCase(txtUnitSN.Text) <> "CLOSE BOX" Then
@@ -832,12 +828,12 @@ Public Class frmMPUnitSN
                     ' Only a box holding at least one unit can be force-closed. A missing or empty
                     ' box gives the same error.
                     If m_Package.CurrentCount > 0 Then
-                        PackageMgr.UpdatePackageStatus(m_Package, CStr("FORCECLOSED"))
-                        UtilityMgr.RemoveCustomData(CStr("PACKAGELEVEL"))
-                        UtilityMgr.RemoveCustomData(CStr("PACKLEVELPACKAGELEVEL"))
+                        PackageMgr.UpdatePackageStatus(m_Package, "FORCECLOSED")
+                        UtilityMgr.RemoveCustomData("PACKAGELEVEL")
+                        UtilityMgr.RemoveCustomData("PACKLEVELPACKAGELEVEL")
                         GeneratedSerialNumber = ""
-                        UtilityMgr.AddCustomData(CStr("Label"), m_Package)
-                        UtilityMgr.AddCustomData(CStr("CloseBox"), CStr("TRUE"))
+                        UtilityMgr.AddCustomData("Label", m_Package)
+                        UtilityMgr.AddCustomData("CloseBox", "TRUE")
                         CloseSubForm()
                     Else
                         m_oErrForm.RaiseError(1000042, "", "")
@@ -861,10 +857,10 @@ Public Class frmMPUnitSN
     Private Function CheckBoardPattern(ByVal BoardSN As String, Optional ByVal Part As String = "") As Boolean
         Try
             CheckBoardPattern = False
-            Dim AL As SettingsCollection = Task.GetSettingCollection(CStr("BOARDUNITPATTERN"))
+            Dim boardPatterns As SettingsCollection = Task.GetSettingCollection("BOARDUNITPATTERN")
             Dim setting As SettingsCollection.Setting
-            UtilityMgr.AddCustomData("BOARDUNITPATTERN", AL)
-            For Each setting In AL
+            UtilityMgr.AddCustomData("BOARDUNITPATTERN", boardPatterns)
+            For Each setting In boardPatterns
                 If BoardSN.ToUpper Like setting.Value.ToUpper Then Return True
             Next
         Catch ex As FFException
@@ -927,7 +923,7 @@ Public Class frmMPUnitSN
                     m_PanelBuilder.Panel = m_PanelSerialNumber
                     m_PanelBuilder.ProductionOrder = m_PanelSerialNumber.ProductionOrder
                     CreatePanel = True
-                    lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(CLng(1200260))
+                    lblUnitSN.Text = ConfigurationMgr.GetLabelTextFromCode(1200260)
                     ' In scan-board mode the first scan only creates or takes the panel unit. The
                     ' label switches to the board prompt and True keeps the form open for the
                     ' boards.
@@ -962,7 +958,7 @@ Public Class frmMPUnitSN
             ' function returned False.
             If CreatePanel = False Then
                 ' Boolean.ToString gives "True", so this passes the same value as m_StartToPO.
-                Dim UnitCol As UnitCollection = UnitMgr.FillPanel(CType(m_PanelBuilder, PanelBuilder), False, IIf(m_StartToPO.ToString.ToUpper = "TRUE", True, False), False)
+                Dim UnitCol As UnitCollection = UnitMgr.FillPanel(m_PanelBuilder, False, IIf(m_StartToPO.ToString.ToUpper = "TRUE", True, False), False)
                 If UnitCol Is Nothing Then
                     m_booSPPanelError = True
                     CreatePanel = False
