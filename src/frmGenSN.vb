@@ -400,9 +400,7 @@ Public Class frmGenSN
     End Function
     'KeyAscii(): Checking the user entry data
     Function KeyAscii(ByVal UserKeyArgument As KeyPressEventArgs) As Short
-        Dim strBuffer As String
-        strBuffer = Asc(UserKeyArgument.KeyChar)
-        KeyAscii = CShort(strBuffer)
+        KeyAscii = CShort(Asc(UserKeyArgument.KeyChar))
     End Function
 #End Region
     'ShowSubForm FFBase function
@@ -774,8 +772,8 @@ Public Class frmGenSN
     'txtNoSN_KeyPress () : Qty of Unit sn create. Unit sn input must equal Quantity ordering
     Private Sub txtNoSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtNoSN.KeyPress
         Try
-            ' Only Enter, character 13, submits; every other key is typed normally.
-            If KeyAscii(e) = 13 Then
+            ' Only Enter submits; every other key is typed normally.
+            If KeyAscii(e) = Keys.Enter Then
                 Dim strMessage As String = "Min: " & m_MinGenSN & " - Max: " & m_MaxGenSN
                 If txtNoSN.Text <> "" Then
 
@@ -1263,7 +1261,7 @@ Public Class frmGenSN
     End Sub
     'cboPackageSN_KeyPress
     Private Sub cboPackageSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPackageSN.KeyPress
-        If KeyAscii(e) = 13 Then
+        If KeyAscii(e) = Keys.Enter Then
             cmdOpenOK_Click(sender, e)
         End If
     End Sub
