@@ -455,7 +455,7 @@ Public Class frmGenSN
                 If Not MyBase.Unit Is Nothing Then
 
                     ' When the unit already has a number of type m_SN_Type, the screen is skipped.
-                    Dim strReturn As String = FlexFlow.UnitMgr.GetSerialNumber(CType(MyBase.Unit, FlexFlow.Unit), m_SN_Type)
+                    Dim strReturn As String = FlexFlow.UnitMgr.GetSerialNumber(MyBase.Unit, m_SN_Type)
                     If strReturn <> "" Then
                         Me.CloseSubForm()
                         Exit Sub
@@ -510,8 +510,8 @@ Public Class frmGenSN
                         End If
                         ' GetPackage is called on each check so that the count and status are read
                         ' fresh, not taken from the copy held in Packages.
-                        If FlexFlow.PackageMgr.GetPackage(CType(MyBase.Packages.Item(nlevel), FlexFlow.Package).SerialNumber).CurrentCount > 0 Then
-                            If FlexFlow.PackageMgr.GetPackage(CType(MyBase.Packages.Item(nlevel), FlexFlow.Package).SerialNumber).Status.ToString.ToUpper = UCase("Shipped") Then
+                        If FlexFlow.PackageMgr.GetPackage(MyBase.Packages.Item(nlevel).SerialNumber).CurrentCount > 0 Then
+                            If FlexFlow.PackageMgr.GetPackage(MyBase.Packages.Item(nlevel).SerialNumber).Status.ToString.ToUpper = UCase("Shipped") Then
                             Else
                                 MyBase.GeneratedSerialNumber = "#!@CLOSEPACKAGEDETAIL@!#"
 
@@ -607,7 +607,7 @@ Public Class frmGenSN
                 ' function returns False.
                 If m_UnitSN <> "" Then
                     If m_objUnit Is Nothing Then
-                        m_objUnit = FlexFlow.UnitMgr.CreateUnit(m_UnitSN, "SerialNumber", CType(MyBase.Part, FlexFlow.Part), CType(MyBase.ProductionOrder, FlexFlow.ProductionOrder), m_StartToPO)
+                        m_objUnit = FlexFlow.UnitMgr.CreateUnit(m_UnitSN, "SerialNumber", MyBase.Part, MyBase.ProductionOrder, m_StartToPO)
                     Else
                         ' The message shows how many units were already made: TOTALSN minus the
                         ' remaining count. With TOTALSN 5 and SNQTY "3" it shows 2. On the first
@@ -726,8 +726,8 @@ Public Class frmGenSN
                                 hSNSettingValue.Add(i, MyBase.Unit.ID)
                             End If
                         ElseIf oSNSettingValue.Value.ToUpper = "PACKAGEID" Then
-                            If CType(MyBase.Packages.Item(1), FlexFlow.Package) Is Nothing = False Then
-                                hSNSettingValue.Add(i, CType(MyBase.Packages.Item(1), FlexFlow.Package).ID)
+                            If MyBase.Packages.Item(1) Is Nothing = False Then
+                                hSNSettingValue.Add(i, MyBase.Packages.Item(1).ID)
                             End If
                         Else
                             hSNSettingValue.Add(i, oSNSettingValue.Value)
@@ -743,9 +743,9 @@ Public Class frmGenSN
             ' unit's order or part, and with neither set the number is drawn from the format
             ' alone.
             If oProductionOrder Is Nothing = False Then
-                oSN = FlexFlow.FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), Nothing, CType(oProductionOrder, FlexFlow.ProductionOrder), oXMLDetailBuilder)
+                oSN = FlexFlow.FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), Nothing, oProductionOrder, oXMLDetailBuilder)
             ElseIf oPart Is Nothing = False Then
-                oSN = FlexFlow.FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), CType(oPart, FlexFlow.Part), Nothing, oXMLDetailBuilder)
+                oSN = FlexFlow.FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), oPart, Nothing, oXMLDetailBuilder)
             Else
                 oSN = FlexFlow.FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), Nothing, Nothing, oXMLDetailBuilder)
             End If
@@ -753,7 +753,7 @@ Public Class frmGenSN
             MyBase.GeneratedSerialNumber = oSN.SerialNumber
             ' Keeping the SerialNumber object lets the catch blocks in the callers hand the number
             ' back through ReuseSerialNumber.
-            MyBase.SerialNumber = CType(oSN, FlexFlow.SerialNumber)
+            MyBase.SerialNumber = oSN
         Catch ex As FFSystem.FFException
             m_oErrForm.RaiseError(ex)
             ' This tells frmGenSN_Load that the task group was reloaded. The function returns the
@@ -1111,7 +1111,7 @@ Public Class frmGenSN
                         MyBase.SerialNumber = Nothing
 
                     End If
-                    m_Package = FlexFlow.PackageMgr.GetPackage(CStr(m_GeneratedSN))
+                    m_Package = FlexFlow.PackageMgr.GetPackage(m_GeneratedSN)
                     StoreData()
                 Else
 
@@ -1176,7 +1176,7 @@ Public Class frmGenSN
                 Dim m_AuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(UCase(cboPackageSN.Text))
                 If Not m_AuditLot Is Nothing Then
                     FlexFlow.UtilityMgr.AddCustomData("OBA_LOTSN", m_AuditLot)
-                    MyBase.AuditLot = CType(m_AuditLot, FlexFlow.AuditLot)
+                    MyBase.AuditLot = m_AuditLot
                     ' RESETLOT marks that an existing lot was reopened rather than a new one
                     ' generated.
                     FlexFlow.UtilityMgr.AddCustomData("RESETLOT", "TRUE")
@@ -1308,7 +1308,7 @@ Public Class frmGenSN
             If m_LotType.ToUpper = "TRUE" Then
                 Icount = oAllOpenLots.Count
                 If Icount >= 1 Then
-                    oLot = CType(oAllOpenLots(Icount), FlexFlow.AuditLot)
+                    oLot = oAllOpenLots(Icount)
                     If Not oLot Is Nothing Then
                         cboPackageSN.Items.Add(oLot.Description)
                     End If
@@ -1333,7 +1333,7 @@ Public Class frmGenSN
                     Dim m_AuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(Trim(CType(cboPackageSN.Items(0), String)))
                     If Not m_AuditLot Is Nothing Then
                         FlexFlow.UtilityMgr.AddCustomData("OBA_LOTSN", m_AuditLot)
-                        MyBase.AuditLot = CType(m_AuditLot, FlexFlow.AuditLot)
+                        MyBase.AuditLot = m_AuditLot
                         CloseSubForm()
                         m_AuditLot = Nothing
                         Exit Sub
