@@ -67,7 +67,7 @@ Public Class frmGenSN
 #Region "Form handling"    'frmGenSN_Load() during form loading
     Private Sub frmGenSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Dim strTemp As String
+            Dim strSNQty As String
 
             RemoveHandler cboPackageSN.KeyUp, AddressOf modMain.AutoCompleteCombo_KeyUp
             AddHandler cboPackageSN.KeyUp, AddressOf modMain.AutoCompleteCombo_KeyUp
@@ -78,10 +78,10 @@ Public Class frmGenSN
             ' typing 5 creates one unit at the key press and stores 4. Each later load creates one
             ' more and stores 3, 2, 1, then 0. At 0 the key is removed, so 5 units are made in
             ' all.
-            strTemp = CStr(FlexFlow.UtilityMgr.GetCustomData("SNQTY"))
-            If strTemp Is Nothing = False Then
-                If CInt(strTemp) > 0 Then
-                    If CreateUnit(CInt(strTemp)) = True Then
+            strSNQty = CStr(FlexFlow.UtilityMgr.GetCustomData("SNQTY"))
+            If strSNQty Is Nothing = False Then
+                If CInt(strSNQty) > 0 Then
+                    If CreateUnit(CInt(strSNQty)) = True Then
                         Me.CloseSubForm()
                         Exit Sub
                     Else
@@ -418,8 +418,8 @@ Public Class frmGenSN
             ' cmdResetBUD_Click sets it again.
             FlexFlow.UtilityMgr.RemovePersistentCustomData("ISRESETBUD")
             cmdResetBUD.Enabled = True
-            Dim strReset As String = CStr(FlexFlow.UtilityMgr.GetCustomData("ALLOWRESETBUD"))
-            If (strReset Is Nothing) = False And UCase(strReset) = "TRUE" Then
+            Dim strResetBUD As String = CStr(FlexFlow.UtilityMgr.GetCustomData("ALLOWRESETBUD"))
+            If (strResetBUD Is Nothing) = False And UCase(strResetBUD) = "TRUE" Then
                 cmdResetBUD.Visible = True
             End If
 
@@ -588,15 +588,14 @@ Public Class frmGenSN
 #Region "Check & create Unit"
     Private Function CreateUnit(ByVal NoOfSN As Integer) As Boolean
         Try
-            Dim oProductData As Hashtable = New Hashtable
-            Dim intSN As Integer
+            Dim intTotalSN As Integer
             CreateUnit = False
             If MyBase.ProductionOrder Is Nothing And MyBase.Part Is Nothing Then
                 m_oErrForm.RaiseError(1000015, m_UnitSN)  'Purchase order & part number have been not entered yet
                 txtNoSN.Focus()
             Else
                 Dim strSNQty As String
-                intSN = CInt(FlexFlow.UtilityMgr.GetCustomData("TOTALSN"))
+                intTotalSN = CInt(FlexFlow.UtilityMgr.GetCustomData("TOTALSN"))
                 strSNQty = CStr(FlexFlow.UtilityMgr.GetCustomData("SNQTY"))
 
                 m_UnitSN = GetNewSN()
@@ -612,8 +611,8 @@ Public Class frmGenSN
                         ' The message shows how many units were already made: TOTALSN minus the
                         ' remaining count. With TOTALSN 5 and SNQTY "3" it shows 2. On the first
                         ' unit SNQTY is still empty, so NoOfSN is used and 5 - 5 gives 0.
-                        Dim SN As Integer = CInt(intSN - IIf(strSNQty = "", NoOfSN, strSNQty))
-                        Dim strMes As String = m_UnitSN & " already exist in database, cannot create it again. Quantity serial number create : " & SN & ".  Click Yes to Skip this serial number and continue generate the next serial number, Click No to stop the process."
+                        Dim intCreatedQty As Integer = CInt(intTotalSN - IIf(strSNQty = "", NoOfSN, strSNQty))
+                        Dim strMes As String = m_UnitSN & " already exist in database, cannot create it again. Quantity serial number create : " & intCreatedQty & ".  Click Yes to Skip this serial number and continue generate the next serial number, Click No to stop the process."
                         Dim intbt As Integer
                         intbt = MsgBox(strMes, MsgBoxStyle.YesNo, "Warning")
                         If intbt = vbYes Then
@@ -1173,15 +1172,15 @@ Public Class frmGenSN
                 m_GeneratedSN = m_Package.SerialNumber
                 Call StoreData()
             Else
-                Dim m_AuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(UCase(cboPackageSN.Text))
-                If Not m_AuditLot Is Nothing Then
-                    FlexFlow.UtilityMgr.AddCustomData("OBA_LOTSN", m_AuditLot)
-                    MyBase.AuditLot = m_AuditLot
+                Dim oAuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(UCase(cboPackageSN.Text))
+                If Not oAuditLot Is Nothing Then
+                    FlexFlow.UtilityMgr.AddCustomData("OBA_LOTSN", oAuditLot)
+                    MyBase.AuditLot = oAuditLot
                     ' RESETLOT marks that an existing lot was reopened rather than a new one
                     ' generated.
                     FlexFlow.UtilityMgr.AddCustomData("RESETLOT", "TRUE")
                 End If
-                m_AuditLot = Nothing
+                oAuditLot = Nothing
             End If
             CloseSubForm()
         Catch ex As FFSystem.FFException
@@ -1330,12 +1329,12 @@ Public Class frmGenSN
                 Exit Sub
             Else
                 If m_LotType.ToUpper = "TRUE" Then
-                    Dim m_AuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(Trim(CType(cboPackageSN.Items(0), String)))
-                    If Not m_AuditLot Is Nothing Then
-                        FlexFlow.UtilityMgr.AddCustomData("OBA_LOTSN", m_AuditLot)
-                        MyBase.AuditLot = m_AuditLot
+                    Dim oAuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(Trim(CType(cboPackageSN.Items(0), String)))
+                    If Not oAuditLot Is Nothing Then
+                        FlexFlow.UtilityMgr.AddCustomData("OBA_LOTSN", oAuditLot)
+                        MyBase.AuditLot = oAuditLot
                         CloseSubForm()
-                        m_AuditLot = Nothing
+                        oAuditLot = Nothing
                         Exit Sub
                     End If
 
