@@ -24,7 +24,7 @@ Public Class clsFunction
             ' The task order is used directly as a collection index. An order at or past Count
             ' skips the loop.
             For i = currentTaskOrder + 1 To currentTaskGroup.Tasks.Count()
-                tk = DirectCast(currentTaskGroup.Tasks(i), Task)
+                tk = currentTaskGroup.Tasks(i)
 
                 If tk.GetSetting(settingName) <> "" Then
                     retValue = tk.GetSetting(settingName)
