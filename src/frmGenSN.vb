@@ -67,7 +67,7 @@ Public Class frmGenSN
 #Region "Form handling"    'frmGenSN_Load() during form loading
     Private Sub frmGenSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Dim strTemp As String
+            Dim strSNQty As String
 
             RemoveHandler cboPackageSN.KeyUp, AddressOf modMain.AutoCompleteCombo_KeyUp
             AddHandler cboPackageSN.KeyUp, AddressOf modMain.AutoCompleteCombo_KeyUp
@@ -78,10 +78,10 @@ Public Class frmGenSN
             ' typing 5 creates one unit at the key press and stores 4. Each later load creates one
             ' more and stores 3, 2, 1, then 0. At 0 the key is removed, so 5 units are made in
             ' all.
-            strTemp = CStr(FlexFlow.UtilityMgr.GetCustomData("SNQTY"))
-            If strTemp Is Nothing = False Then
-                If CInt(strTemp) > 0 Then
-                    If CreateUnit(CInt(strTemp)) = True Then
+            strSNQty = CStr(FlexFlow.UtilityMgr.GetCustomData("SNQTY"))
+            If strSNQty Is Nothing = False Then
+                If CInt(strSNQty) > 0 Then
+                    If CreateUnit(CInt(strSNQty)) = True Then
                         Me.CloseSubForm()
                         Exit Sub
                     Else
@@ -400,9 +400,7 @@ Public Class frmGenSN
     End Function
     'KeyAscii(): Checking the user entry data
     Function KeyAscii(ByVal UserKeyArgument As KeyPressEventArgs) As Short
-        Dim strBuffer As String
-        strBuffer = Asc(UserKeyArgument.KeyChar)
-        KeyAscii = CShort(strBuffer)
+        KeyAscii = CShort(Asc(UserKeyArgument.KeyChar))
     End Function
 #End Region
     'ShowSubForm FFBase function
@@ -420,8 +418,8 @@ Public Class frmGenSN
             ' cmdResetBUD_Click sets it again.
             FlexFlow.UtilityMgr.RemovePersistentCustomData("ISRESETBUD")
             cmdResetBUD.Enabled = True
-            Dim strReset As String = CStr(FlexFlow.UtilityMgr.GetCustomData("ALLOWRESETBUD"))
-            If (strReset Is Nothing) = False And UCase(strReset) = "TRUE" Then
+            Dim strResetBUD As String = CStr(FlexFlow.UtilityMgr.GetCustomData("ALLOWRESETBUD"))
+            If (strResetBUD Is Nothing) = False And UCase(strResetBUD) = "TRUE" Then
                 cmdResetBUD.Visible = True
             End If
 
@@ -457,7 +455,7 @@ Public Class frmGenSN
                 If Not MyBase.Unit Is Nothing Then
 
                     ' When the unit already has a number of type m_SN_Type, the screen is skipped.
-                    Dim strReturn As String = FlexFlow.UnitMgr.GetSerialNumber(CType(MyBase.Unit, FlexFlow.Unit), m_SN_Type)
+                    Dim strReturn As String = FlexFlow.UnitMgr.GetSerialNumber(MyBase.Unit, m_SN_Type)
                     If strReturn <> "" Then
                         Me.CloseSubForm()
                         Exit Sub
@@ -512,8 +510,8 @@ Public Class frmGenSN
                         End If
                         ' GetPackage is called on each check so that the count and status are read
                         ' fresh, not taken from the copy held in Packages.
-                        If FlexFlow.PackageMgr.GetPackage(CType(MyBase.Packages.Item(nlevel), FlexFlow.Package).SerialNumber).CurrentCount > 0 Then
-                            If FlexFlow.PackageMgr.GetPackage(CType(MyBase.Packages.Item(nlevel), FlexFlow.Package).SerialNumber).Status.ToString.ToUpper = UCase("Shipped") Then
+                        If FlexFlow.PackageMgr.GetPackage(MyBase.Packages.Item(nlevel).SerialNumber).CurrentCount > 0 Then
+                            If FlexFlow.PackageMgr.GetPackage(MyBase.Packages.Item(nlevel).SerialNumber).Status.ToString.ToUpper = UCase("Shipped") Then
                             Else
                                 MyBase.GeneratedSerialNumber = "#!@CLOSEPACKAGEDETAIL@!#"
 
@@ -590,15 +588,14 @@ Public Class frmGenSN
 #Region "Check & create Unit"
     Private Function CreateUnit(ByVal NoOfSN As Integer) As Boolean
         Try
-            Dim oProductData As Hashtable = New Hashtable
-            Dim intSN As Integer
+            Dim intTotalSN As Integer
             CreateUnit = False
             If MyBase.ProductionOrder Is Nothing And MyBase.Part Is Nothing Then
                 m_oErrForm.RaiseError(1000015, m_UnitSN)  'Purchase order & part number have been not entered yet
                 txtNoSN.Focus()
             Else
                 Dim strSNQty As String
-                intSN = CInt(FlexFlow.UtilityMgr.GetCustomData("TOTALSN"))
+                intTotalSN = CInt(FlexFlow.UtilityMgr.GetCustomData("TOTALSN"))
                 strSNQty = CStr(FlexFlow.UtilityMgr.GetCustomData("SNQTY"))
 
                 m_UnitSN = GetNewSN()
@@ -609,13 +606,13 @@ Public Class frmGenSN
                 ' function returns False.
                 If m_UnitSN <> "" Then
                     If m_objUnit Is Nothing Then
-                        m_objUnit = FlexFlow.UnitMgr.CreateUnit(m_UnitSN, "SerialNumber", CType(MyBase.Part, FlexFlow.Part), CType(MyBase.ProductionOrder, FlexFlow.ProductionOrder), m_StartToPO)
+                        m_objUnit = FlexFlow.UnitMgr.CreateUnit(m_UnitSN, "SerialNumber", MyBase.Part, MyBase.ProductionOrder, m_StartToPO)
                     Else
                         ' The message shows how many units were already made: TOTALSN minus the
                         ' remaining count. With TOTALSN 5 and SNQTY "3" it shows 2. On the first
                         ' unit SNQTY is still empty, so NoOfSN is used and 5 - 5 gives 0.
-                        Dim SN As Integer = CInt(intSN - IIf(strSNQty = "", NoOfSN, strSNQty))
-                        Dim strMes As String = m_UnitSN & " already exist in database, cannot create it again. Quantity serial number create : " & SN & ".  Click Yes to Skip this serial number and continue generate the next serial number, Click No to stop the process."
+                        Dim intCreatedQty As Integer = CInt(intTotalSN - IIf(strSNQty = "", NoOfSN, strSNQty))
+                        Dim strMes As String = m_UnitSN & " already exist in database, cannot create it again. Quantity serial number create : " & intCreatedQty & ".  Click Yes to Skip this serial number and continue generate the next serial number, Click No to stop the process."
                         Dim intbt As Integer
                         intbt = MsgBox(strMes, MsgBoxStyle.YesNo, "Warning")
                         If intbt = vbYes Then
@@ -728,8 +725,8 @@ Public Class frmGenSN
                                 hSNSettingValue.Add(i, MyBase.Unit.ID)
                             End If
                         ElseIf oSNSettingValue.Value.ToUpper = "PACKAGEID" Then
-                            If CType(MyBase.Packages.Item(1), FlexFlow.Package) Is Nothing = False Then
-                                hSNSettingValue.Add(i, CType(MyBase.Packages.Item(1), FlexFlow.Package).ID)
+                            If MyBase.Packages.Item(1) Is Nothing = False Then
+                                hSNSettingValue.Add(i, MyBase.Packages.Item(1).ID)
                             End If
                         Else
                             hSNSettingValue.Add(i, oSNSettingValue.Value)
@@ -745,9 +742,9 @@ Public Class frmGenSN
             ' unit's order or part, and with neither set the number is drawn from the format
             ' alone.
             If oProductionOrder Is Nothing = False Then
-                oSN = FlexFlow.FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), Nothing, CType(oProductionOrder, FlexFlow.ProductionOrder), oXMLDetailBuilder)
+                oSN = FlexFlow.FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), Nothing, oProductionOrder, oXMLDetailBuilder)
             ElseIf oPart Is Nothing = False Then
-                oSN = FlexFlow.FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), CType(oPart, FlexFlow.Part), Nothing, oXMLDetailBuilder)
+                oSN = FlexFlow.FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), oPart, Nothing, oXMLDetailBuilder)
             Else
                 oSN = FlexFlow.FlexFlowMgr.GetNewSerialNumber(m_SNFormat, CBool(m_ReUseSNByStation), Nothing, Nothing, oXMLDetailBuilder)
             End If
@@ -755,7 +752,7 @@ Public Class frmGenSN
             MyBase.GeneratedSerialNumber = oSN.SerialNumber
             ' Keeping the SerialNumber object lets the catch blocks in the callers hand the number
             ' back through ReuseSerialNumber.
-            MyBase.SerialNumber = CType(oSN, FlexFlow.SerialNumber)
+            MyBase.SerialNumber = oSN
         Catch ex As FFSystem.FFException
             m_oErrForm.RaiseError(ex)
             ' This tells frmGenSN_Load that the task group was reloaded. The function returns the
@@ -774,8 +771,8 @@ Public Class frmGenSN
     'txtNoSN_KeyPress () : Qty of Unit sn create. Unit sn input must equal Quantity ordering
     Private Sub txtNoSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtNoSN.KeyPress
         Try
-            ' Only Enter, character 13, submits; every other key is typed normally.
-            If KeyAscii(e) = 13 Then
+            ' Only Enter submits; every other key is typed normally.
+            If KeyAscii(e) = Keys.Enter Then
                 Dim strMessage As String = "Min: " & m_MinGenSN & " - Max: " & m_MaxGenSN
                 If txtNoSN.Text <> "" Then
 
@@ -1113,7 +1110,7 @@ Public Class frmGenSN
                         MyBase.SerialNumber = Nothing
 
                     End If
-                    m_Package = FlexFlow.PackageMgr.GetPackage(CStr(m_GeneratedSN))
+                    m_Package = FlexFlow.PackageMgr.GetPackage(m_GeneratedSN)
                     StoreData()
                 Else
 
@@ -1175,15 +1172,15 @@ Public Class frmGenSN
                 m_GeneratedSN = m_Package.SerialNumber
                 Call StoreData()
             Else
-                Dim m_AuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(UCase(cboPackageSN.Text))
-                If Not m_AuditLot Is Nothing Then
-                    FlexFlow.UtilityMgr.AddCustomData("OBA_LOTSN", m_AuditLot)
-                    MyBase.AuditLot = CType(m_AuditLot, FlexFlow.AuditLot)
+                Dim oAuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(UCase(cboPackageSN.Text))
+                If Not oAuditLot Is Nothing Then
+                    FlexFlow.UtilityMgr.AddCustomData("OBA_LOTSN", oAuditLot)
+                    MyBase.AuditLot = oAuditLot
                     ' RESETLOT marks that an existing lot was reopened rather than a new one
                     ' generated.
                     FlexFlow.UtilityMgr.AddCustomData("RESETLOT", "TRUE")
                 End If
-                m_AuditLot = Nothing
+                oAuditLot = Nothing
             End If
             CloseSubForm()
         Catch ex As FFSystem.FFException
@@ -1263,7 +1260,7 @@ Public Class frmGenSN
     End Sub
     'cboPackageSN_KeyPress
     Private Sub cboPackageSN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboPackageSN.KeyPress
-        If KeyAscii(e) = 13 Then
+        If KeyAscii(e) = Keys.Enter Then
             cmdOpenOK_Click(sender, e)
         End If
     End Sub
@@ -1310,7 +1307,7 @@ Public Class frmGenSN
             If m_LotType.ToUpper = "TRUE" Then
                 Icount = oAllOpenLots.Count
                 If Icount >= 1 Then
-                    oLot = CType(oAllOpenLots(Icount), FlexFlow.AuditLot)
+                    oLot = oAllOpenLots(Icount)
                     If Not oLot Is Nothing Then
                         cboPackageSN.Items.Add(oLot.Description)
                     End If
@@ -1332,12 +1329,12 @@ Public Class frmGenSN
                 Exit Sub
             Else
                 If m_LotType.ToUpper = "TRUE" Then
-                    Dim m_AuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(Trim(CType(cboPackageSN.Items(0), String)))
-                    If Not m_AuditLot Is Nothing Then
-                        FlexFlow.UtilityMgr.AddCustomData("OBA_LOTSN", m_AuditLot)
-                        MyBase.AuditLot = CType(m_AuditLot, FlexFlow.AuditLot)
+                    Dim oAuditLot As FlexFlow.AuditLot = FlexFlow.TestMgr.GetAuditLot(Trim(CType(cboPackageSN.Items(0), String)))
+                    If Not oAuditLot Is Nothing Then
+                        FlexFlow.UtilityMgr.AddCustomData("OBA_LOTSN", oAuditLot)
+                        MyBase.AuditLot = oAuditLot
                         CloseSubForm()
-                        m_AuditLot = Nothing
+                        oAuditLot = Nothing
                         Exit Sub
                     End If
 
