@@ -68,7 +68,7 @@ Public Class frmMPGenSN
 
     End Sub
 
-    Private Sub frmGenSN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMPGenSN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
 
             Dim NoOfSN As Integer

@@ -350,7 +350,7 @@ Public Class frmMPUnitSN
             Return False
         End Try
     End Function
-    Private Sub frmUnitSN_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMPUnitSN_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             txtUnitSN.Text = ""
             txtUnitSN.Focus()
@@ -365,7 +365,7 @@ Public Class frmMPUnitSN
     ''' The box is cleared whenever the form is activated again, for example after an error dialog
     ''' closes.
     ''' </summary>
-    Private Sub frmUnitSN_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmMPUnitSN_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         Try
             txtUnitSN.Text = ""
             txtUnitSN.Focus()
@@ -376,7 +376,7 @@ Public Class frmMPUnitSN
         End Try
     End Sub
 
-    Private Sub frmUnitSN_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
+    Private Sub frmMPUnitSN_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
         Try
             txtUnitSN.Text = ""
             txtUnitSN.Focus()

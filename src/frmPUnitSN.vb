@@ -168,7 +168,7 @@ Partial Public Class frmPUnitSN
             End If
 
             MyBase.ShowSubForm()
-            frmUnitSN_Load(Nothing, Nothing)
+            frmPUnitSN_Load(Nothing, Nothing)
             SetLanguage()
             cmdReset.Visible = True
             ShiftFocus(txtUnitSN)
@@ -554,7 +554,7 @@ Partial Public Class frmPUnitSN
 
     End Function
 
-    Private Sub frmUnitSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmPUnitSN_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             txtUnitSN.Text = ""
             txtUnitSN.Focus()
@@ -570,7 +570,7 @@ Partial Public Class frmPUnitSN
     ''' <summary>
     ''' Any partly typed SN is dropped whenever the form is activated.
     ''' </summary>
-    Private Sub frmUnitSN_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmPUnitSN_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         Try
             txtUnitSN.Text = ""
             txtUnitSN.Focus()
@@ -582,7 +582,7 @@ Partial Public Class frmPUnitSN
 
     End Sub
 
-    Private Sub frmUnitSN_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
+    Private Sub frmPUnitSN_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
         Try
             txtUnitSN.Text = ""
             txtUnitSN.Focus()

@@ -299,10 +299,10 @@ Public Class frmPackageSN
     ''' <summary>
     ''' Function to check access of the current or a newly logged in employee
     ''' </summary>
-    ''' <param name="Type">To check the open box or close box</param>
+    ''' <param name="Operation">To check the open box or close box</param>
     ''' <returns>Boolean: TRUE if 1. current employee is in the group with access right,
     '''          2. "Login" is successful with an employee in the group with access right</returns>
-    Private Function CheckAccess(Optional ByVal Type As String = "OpenBox") As Boolean
+    Private Function CheckAccess(Optional ByVal Operation As String = "OpenBox") As Boolean
         Try
             Dim frmLogin As New FFLogin
             Dim bolResult As Boolean
@@ -310,13 +310,13 @@ Public Class frmPackageSN
             ' The current employee is checked first. Otherwise a login prompt lets another
             ' employee with the right grant it. A login result other than Success or Cancel
             ' returns False without a message.
-            bolResult = EmployeeMgr.CurrentEmployee.HasAccess("Station", "Package", Type)
+            bolResult = EmployeeMgr.CurrentEmployee.HasAccess("Station", "Package", Operation)
             If bolResult Then Return True
             With frmLogin
                 .ShowLogin()
                 Select Case .Result
                     Case FFLogin.LoginResult.Success
-                        bolResult = .LoginEmployee.HasAccess("Station", "Package", Type)
+                        bolResult = .LoginEmployee.HasAccess("Station", "Package", Operation)
                         If bolResult Then
                             Return True
                         Else
